@@ -57,7 +57,7 @@ Public Class CLS_ConfigDineroElectronicoBAL
     Public Function cargaDatosConexionIniales() As CLS_ConfigDineroElectronicoInfo
         Dim DineroElectronicoInfo As New CLS_ConfigDineroElectronicoInfo
 
-        DineroElectronicoInfo.serverName = "203.0.113.10"
+        DineroElectronicoInfo.serverName = System.Configuration.ConfigurationManager.AppSettings("DineroElectronicoServer")
         DineroElectronicoInfo.BddName = "dbDineroElectronicOeMinetra"
         DineroElectronicoInfo.UserName = "<db-user>"
         DineroElectronicoInfo.Password = "<password>"

@@ -60,10 +60,8 @@ Public Class Frm_AbonarSaldo
 
             If DineroElectronicoInfo.BancoCajaDeposito > 0 Then
 
-                ' The stored BancoCajaDeposito is used as a 1-based position in the merchant list,
-                ' not as a num_doc value. For example, 3 selects the third row. A value above the
-                ' row count throws, and the catch below then ends the program.
-                ComboBox_BancoDeposito.SelectedIndex = DineroElectronicoInfo.BancoCajaDeposito - 1
+                ' The stored BancoCajaDeposito is the num_doc of the merchant row.
+                ComboBox_BancoDeposito.SelectedValue = DineroElectronicoInfo.BancoCajaDeposito
                 ComboBox_BancoDeposito.Enabled = False
             End If
 
@@ -109,7 +107,7 @@ Public Class Frm_AbonarSaldo
                     ' confirmation.
                     If CveMovimiento = "D" Then
                         ' Only the first matching row's IdCuenta receives the deposit.
-                        Dim IdTransaccion As Integer = CLS_DineroElectronicoBAL.SaveDeposito(CLng(Info(0)("IdCuenta").ToString.Trim), _
+                        Dim IdTransaccion As Integer = CLS_DineroElectronicoBAL.SaveDeposito(CLng(Info.Rows(0)("IdCuenta").ToString.Trim), _
                                                                                              CantidadADepositarRetirar, _
                                                                                              BancoCajaDeposito, DineroElectronicoInfo)
                         ' A result of zero or less shows nothing and keeps the amount entered.

@@ -69,9 +69,8 @@ DineroElectronicoBal.dtBancoDeposito(DineroElectronicoInfo)
 
 
             If DineroElectronicoInfo.BancoCajaDeposito > 0 Then
-                ' Maps the stored value to a list position, so a stored 3 selects the third row
-                ' (index 2). A value past the row count throws and lands in the Catch below.
-                Me.ComboBox_BancoDeposito.SelectedIndex = DineroElectronicoInfo.BancoCajaDeposito - 1
+                ' The stored value is the num_doc of the merchant row.
+                Me.ComboBox_BancoDeposito.SelectedValue = DineroElectronicoInfo.BancoCajaDeposito
                 Me.ComboBox_BancoDeposito.Enabled = False
             Else
                 Me.ComboBox_BancoDeposito.SelectedIndex = -1

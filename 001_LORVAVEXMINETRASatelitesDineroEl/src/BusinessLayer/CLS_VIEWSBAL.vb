@@ -589,7 +589,7 @@ Public Class CLS_VIEWSBAL
         Dim _Template_Vista As New CoreFoundation.eBOOK.BusinessLayer.CLS_Template("gConfig")
 
 
-        _View.Description = "Proveedor Tarjetas"
+        _View.Description = "gConfig"
         _View.Fields = _Template_Factura.Fields
         _View.BookId = book.Id
         _View.ParentTemplate = _Template_Factura.Id

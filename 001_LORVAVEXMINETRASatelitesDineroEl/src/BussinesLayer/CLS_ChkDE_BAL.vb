@@ -1,5 +1,5 @@
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
-Imports LORVAVEX.MINETRA.Satelites.DineroElectronico.BusinessLayer.CLS_eClientBAL
+Imports LORVAVEX.MINETRA.Satelites.DineroElectronico.BussinesLayer.CLS_eClientBAL
 
 Namespace BussinesLayer
 
@@ -137,6 +137,10 @@ Namespace BussinesLayer
                 'DE_Config
                 Dim clsDeConfigBal As New CLS_DE_ConfigBAL()
                 list.Add(clsDeConfigBal.GetBookStructure(m_AssemblyName))
+
+                ' Puntos: facturas que otorgaron puntos y consumos con puntos
+                list.Add(New CLS_DE_VentasBAL().GetBookStructure(m_AssemblyName))
+                list.Add(New CLS_DE_UsoPuntosBAL().GetBookStructure(m_AssemblyName))
 
                 ' Poliza de eClient
                 Dim mPolizaBAL As New CoreFoundation.eBook.BusinessLayer.DefaultBooks.CLS_PolizaBAL("ePoliza")

@@ -76,9 +76,9 @@ Namespace Classes
               Dim puntosAcancelar As Double = 0
 
 
-              ' Two parameters are read: the document number and the points. A non-numeric value,
-              ' or a missing second value, throws, and the outer Catch shows the message.
-              If Not Me.ParameterList Is Nothing AndAlso Me.ParameterList.Count > 0 Then
+              ' Two parameters are read: the document number and the points. A non-numeric value
+              ' throws, and the outer Catch shows the message.
+              If Not Me.ParameterList Is Nothing AndAlso Me.ParameterList.Count > 1 Then
                 idNumDoc_BitacoraPuntoDeVenta = CInt(Me.ParameterList(0).ToString)
                 puntosAcancelar = CDbl(Me.ParameterList(1).ToString)
               Else

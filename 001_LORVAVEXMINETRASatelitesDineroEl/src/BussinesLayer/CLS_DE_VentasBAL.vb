@@ -1,0 +1,9 @@
+Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
+
+Namespace BussinesLayer
+    Public Class CLS_DE_VentasBAL
+        Public Function GetBookStructure(ByVal AssemblyName As String) As CLS_BookStructure
+            Return CLS_DEBooks.BookStructure(AssemblyName, "DE_Ventas", "Ventas con puntos", CLS_DEBooks.PuntosFields)
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,11 @@
+CREATE PROCEDURE usp_CARGOSOCIO
+    @TARJETA nvarchar(50),
+    @PVENTA nvarchar(50),
+    @NUMREF nvarchar(50),
+    @MONTO decimal(18,4),
+    @USUARIO nvarchar(50)
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC sp_CargoCreditoSocio @TARJETA, @PVENTA, @NUMREF, @MONTO, 0, @USUARIO
+END

@@ -1,0 +1,46 @@
+Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
+Imports LORVAVEX.MINETRA.Satelites.DineroElectronico.BussinesLayer
+Imports LORVAVEX.PROCNASA.DataAccess
+Imports Xunit
+
+<Collection("Sql")>
+Public Class CheckTests
+    Private ReadOnly Sql As SqlServerFixture
+
+    Public Sub New(sql As SqlServerFixture)
+        Me.Sql = sql
+    End Sub
+
+    Private Function Counts() As String
+        Dim tables = SqlHelper.ExecuteDatatable("SELECT name FROM sysobjects WHERE xtype = 'U' ORDER BY name", LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
+        Return String.Join(" ", tables.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "=" & Scalar("SELECT COUNT(*) FROM [" & r(0).ToString & "]").ToString)) &
+               " objects=" & Scalar("SELECT COUNT(*) FROM sysobjects").ToString
+    End Function
+
+    <Fact>
+    Public Sub CheckInstallsTheModuleOnceAndReportsItsProgress()
+        NewSystem(Sql, installed:=False)
+        Dim check As New CLS_ChkDE_BAL()
+        Dim progress As New List(Of Integer)
+        AddHandler check.ProgressPercent, Sub(p) progress.Add(p)
+        check.ExecuteAssemblyBookStructure()
+
+        Dim books As New CLS_Book
+        For Each name In {"eClient", "TarjetasDineroElectr", "PuntosDeVenta", "Ticket", "ePoliza", "DE_Ventas", "DE_UsoPuntos", "DE_RegimenFiscal", "DE_UsoCFDI"}
+            Assert.True(books.ChkifBookExists(name), name)
+        Next
+        For Each name In {"tr_altaSocio", "SP_AltaSocio", "sp_CargoCreditoSocio", "usp_CARGOSOCIO", "usp_CREDITOSOCIO", "fnt_SALDO_DineroElectronico", "CargoSocio", "CreditoSocio"}
+            Assert.True(SqlHelper.StoreProcedureExists(name), name)
+        Next
+        Assert.Equal(24, CInt(Scalar("SELECT COUNT(*) FROM " & books.GetBook("DE_UsoCFDI").HeaderTableName)))
+        Assert.True(New CLS_ReportBAL().GetId("API_GetSaldo") > 0)
+        Assert.True(New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks.CLS_SubSet().GetSubSetConfiguration("REWORDS").Id > 0)
+        Assert.Equal(100, progress.Last())
+        Assert.Equal(check.ProgressTable.Rows.Count, progress.Count)
+
+        Dim before = Counts()
+        Dim again As New CLS_ChkDE_BAL()
+        again.ExecuteAssemblyBookStructure()
+        Assert.Equal(before, Counts())
+    End Sub
+End Class
