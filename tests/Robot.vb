@@ -4,7 +4,8 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Plays the user while the program runs an option: on a timer of the UI thread it answers each
 ''' message box (recording its text; Yes or OK unless an answer was queued) and runs the
-''' given steps, one a tick, on the open form; with no steps left it closes the form.
+''' given steps, one a tick, on the open form; with no steps left it closes the form. A run
+''' that takes over a minute is ended.
 ''' </summary>
 Public Class Robot
     Implements IDisposable
@@ -12,7 +13,8 @@ Public Class Robot
     Private ReadOnly m_Steps As New Queue(Of Action(Of Form))
     Private ReadOnly m_Answers As New Queue(Of DialogResult)
     Private ReadOnly m_Timer As New Timer With {.Interval = 20}
-    Private m_Busy As Boolean
+    Private m_Busy As Form
+    Private ReadOnly m_Started As Date = Now
 
     Public Sub New(ParamArray steps As Action(Of Form)())
         For Each s In steps
@@ -35,20 +37,24 @@ Public Class Robot
         If top Is Nothing Then Return
         If top.GetType().Name = "MessageBoxForm" Then
             Messages.Add(CStr(top.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(top)))
-            Dim offered = top.Controls.OfType(Of Button)().Select(Function(b) b.DialogResult).ToList()
-            top.DialogResult = If(m_Answers.Count > 0, m_Answers.Dequeue(), If(offered.Contains(DialogResult.Yes), DialogResult.Yes, DialogResult.OK))
+            Dim offersYes = top.Controls.OfType(Of Button)().Any(Function(b) b.Text = "Yes")
+            top.DialogResult = If(m_Answers.Count > 0, m_Answers.Dequeue(), If(offersYes, DialogResult.Yes, DialogResult.OK))
             top.Close()
-        ElseIf m_Busy Then
+        ElseIf (Now - m_Started).TotalSeconds > 60 Then
+            Messages.Add("(sin respuesta)")
+            m_Steps.Clear()
+            top.Close()
+        ElseIf top Is m_Busy Then
             Return
         ElseIf m_Steps.Count > 0 Then
             ' Run after this tick returns, so that the timer keeps answering the message boxes the step opens.
             Dim stepToRun = m_Steps.Dequeue()
-            m_Busy = True
+            m_Busy = top
             top.BeginInvoke(New MethodInvoker(Sub()
                                                   Try
                                                       stepToRun(top)
                                                   Finally
-                                                      m_Busy = False
+                                                      m_Busy = Nothing
                                                   End Try
                                               End Sub))
         Else

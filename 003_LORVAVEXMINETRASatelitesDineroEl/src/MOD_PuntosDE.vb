@@ -6,11 +6,11 @@ Imports LORVAVEX.MINETRA.Satelites.Facturak
 
 ''' <summary>
 ''' What the points forms share: the invoice XML of the point of sale, read from the folder of
-''' the setting CarpetaXML, and the points documents (books DE_Ventas and DE_UsoPuntos).
+''' the setting CarpetaXML (relative to the program's folder), and the points documents (books DE_Ventas and DE_UsoPuntos).
 ''' </summary>
 Public Module MOD_PuntosDE
     Public Function LeeComprobante(ByVal NombreXML As String) As CLS_ComprobanteInfo
-        Return DeserializeConprobante(File.ReadAllText(Path.Combine(ConfigurationManager.AppSettings("CarpetaXML"), NombreXML)))
+        Return DeserializeConprobante(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ConfigurationManager.AppSettings("CarpetaXML"), NombreXML)))
     End Function
 
     ''' <summary>

@@ -1,4 +1,5 @@
 Imports System.Configuration
+Imports LORVAVEX.PROCNASA.GLOBAL
 Imports LORVAVEX.MINETRA.Satelites.DineroElectronico.BussinesLayer
 Imports LORVAVEX.MINETRA.Satelites.Facturak
 
@@ -13,10 +14,12 @@ Public Class frmDE_CalculoPuntosXML
     Private Comprobante As CLS_ComprobanteInfo
     Private Puntos As Double
 
-    ''' <summary>The connection of the electronic-money accounts of a company: the setting "DE_&lt;id&gt;".</summary>
+    ''' <summary>
+    ''' The connection of a company's electronic-money accounts: they live in the book database
+    ''' (CONN_STRING_BOOK) with the rest of its accounting.
+    ''' </summary>
     Public Function GetStringConexion_DE(ByVal IdEmpresa As Integer) As String
-        Dim Setting As ConnectionStringSettings = ConfigurationManager.ConnectionStrings("DE_" & IdEmpresa)
-        Return If(Setting Is Nothing, Nothing, Setting.ConnectionString)
+        Return CONFIG.CONN_STRING_BOOK
     End Function
 
     Private Sub frmDE_CalculoPuntosXML_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -57,7 +60,7 @@ Public Class frmDE_CalculoPuntosXML
                 MessageBox.Show("La Tarjeta " & Tarjeta & " no existe o no tiene cliente asignado.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
-            Dim CreditoBAL As New CLS_CargaAybChequeBAL With {.ConnectionString = GetStringConexion_DE(92433)}
+            Dim CreditoBAL As New CLS_CargaAybChequeBAL With {.ConnectionString = CONFIG.CONN_STRING_BOOK}
             If CreditoBAL.CreditoSaldo(Tarjeta, Comprobante.PuntoVenta, Comprobante.NumReferencia, Puntos) = 1 Then
                 GuardaDocumentoPuntos("DE_Ventas", Comprobante, Tarjeta, Puntos)
                 MessageBox.Show("Se otorgaron " & Puntos.ToString("N2") & " puntos a la Tarjeta " & Tarjeta & ".", "", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -481,7 +481,7 @@ Namespace Classes
 
       Try
 
-        Dim cargAyB As New CLS_CargaAybChequeBAL()
+        Dim cargAyB As New CLS_CargaAybChequeBAL() With {.ConnectionString = LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK}
         Dim res As Integer = cargAyB.AbonarCheque("7519359713648045", "REST99", 99, 750.5)
 
         If res = 1 Then
