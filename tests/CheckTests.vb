@@ -18,6 +18,23 @@ Public Class CheckTests
     End Function
 
     <Fact>
+    Public Sub CheckOptionAsksFirstAndAnsweredNoWritesNothing()
+        NewSystem(Sql, installed:=False)
+        Dim r = New Robot().Answering(DialogResult.No).Run("CHK")
+        Assert.Single(r.Messages)
+        Assert.StartsWith("Se verificará la estructura de las tablas", r.Messages(0))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM sysobjects")))
+    End Sub
+
+    <Fact>
+    Public Sub CheckOptionAnsweredYesInstallsTheModule()
+        NewSystem(Sql, installed:=False)
+        Dim r = New Robot().Run("CHK")
+        Assert.Equal("Proceso de verificación terminado correctamente.", r.Messages.Last())
+        Assert.True(New CLS_Book().ChkifBookExists("eClient"))
+    End Sub
+
+    <Fact>
     Public Sub CheckInstallsTheModuleOnceAndReportsItsProgress()
         NewSystem(Sql, installed:=False)
         Dim check As New CLS_ChkDE_BAL()

@@ -19,11 +19,7 @@ Public Class DeOptionTests
     End Sub
 
     Private Shared Function Run(key As String, r As Robot, ParamArray parameters As String()) As Robot
-        Using r
-            Dim options As New CLS_OptionMenu(key) With {.ParameterList = parameters.ToList()}
-            options.PerformOption()
-        End Using
-        Return r
+        Return r.Run(key, parameters)
     End Function
 
     Private Shared Function Balance(card As String) As Double

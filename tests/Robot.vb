@@ -62,9 +62,22 @@ Public Class Robot
         End If
     End Sub
 
+    ''' <summary>Stops, and closes what the option left open (the progress and wait windows).</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         m_Timer.Dispose()
+        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Close()
+        Next
     End Sub
+
+    ''' <summary>Runs an option of the menu as the program's start does, with this robot playing the user.</summary>
+    Public Function Run(key As String, ParamArray parameters As String()) As Robot
+        Using Me
+            Dim options As New LORVAVEX.MINETRA.Satelites.DineroElectronico.Classes.CLS_OptionMenu(key) With {.ParameterList = parameters.ToList()}
+            options.PerformOption()
+        End Using
+        Return Me
+    End Function
 
     ''' <summary>A control or component of the form, by its name.</summary>
     Public Shared Function Find(form As Form, name As String) As Object
