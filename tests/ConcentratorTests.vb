@@ -1,0 +1,43 @@
+Imports System.IO
+Imports LORVAVEX.MINETRA.Satelites.DineroElectronico.Utilities
+Imports LORVAVEX.PROCNASA.DataAccess
+Imports LORVAVEX.PROCNASA.GLOBAL
+Imports Xunit
+
+''' <summary>Option AC: the imported invoices go to the electronic-money concentrator.</summary>
+<Collection("Sql")>
+Public Class ConcentratorTests
+    Private Const Address As String = "http://127.0.0.1:18733/DineroElectronicoService/"
+    Private ReadOnly Sql As SqlServerFixture
+
+    Public Sub New(sql As SqlServerFixture)
+        Me.Sql = sql
+        Dim database = NewSystem(sql, installed:=False)
+        RunScript(sql, database, "002_LORVAVEXMINETRASatelitesFacturak/src/Database/Interfaces.sql")
+        For Each folio In {"101", "102"}
+            SqlHelper.ExecuteNonQuery("INSERT INTO FacturaEncabezado (Serie, NoFacturaFolio, Fecha, ReceptorRazonSocial, SubTotal, DescuentoImporte, IvaImporte, IshImporte, TotalFactura) " &
+                                      "VALUES ('HOT', '" & folio & "', GETDATE(), 'Huésped " & folio & "', 100, 0, 16, 3, 119)", CONFIG.SystemConnectionString)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TheInvoicesAreSentAndTheServiceHoldsThem()
+        Using service As New DineroElectronicoService.Service(Address, Path.Combine(Path.GetTempPath(), "de-service-" & Guid.NewGuid().ToString("N")))
+            service.Start()
+            Dim r = New Robot(Sub(f) Robot.Click(f, "SendSimpleButton")).Run("AC")
+            Assert.Equal({"Facturas transmitidas: 2."}, r.Messages)
+            Assert.Equal(2, service.Invoices.Rows.Count)
+            Dim second = DeserializeConprobante(CStr(service.Invoices.Rows(1)("Comprobante")))
+            Assert.Equal(102L, second.NumReferencia)
+            Assert.Equal("Huésped 102", second.NombreHuesp)
+            Assert.Equal(119D, second.totImporte)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AStoppedServiceIsReported()
+        Dim r = New Robot(Sub(f) Robot.Click(f, "SendSimpleButton")).Run("AC")
+        Assert.Single(r.Messages)
+        Assert.StartsWith("No se pudo conectar con el concentrador de Dinero Electrónico", r.Messages(0))
+    End Sub
+End Class
