@@ -178,3 +178,10 @@ CREATE TABLE [FacturaVehiculoUsado] (
     [MontoEnajenacion] decimal(18,4)
 )
 GO
+IF NOT EXISTS (SELECT * FROM sysobjects WHERE name = 'FacturaSerie')
+CREATE TABLE [FacturaSerie] (
+    [Id] int IDENTITY(1,1) PRIMARY KEY,
+    [Serie] nvarchar(50),
+    [BookId] int
+)
+GO

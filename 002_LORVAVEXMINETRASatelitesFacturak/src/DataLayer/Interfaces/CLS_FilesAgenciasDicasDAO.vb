@@ -699,7 +699,7 @@ Namespace DataLayer.Interfaces
                                     .NumeroSerie = PROCNASA.Funciones.sqlEscape(mStrings(1).Trim()),
                                     .Marca = PROCNASA.Funciones.sqlEscape(mStrings(2).Trim()),
                                     .Tipo = PROCNASA.Funciones.sqlEscape(mStrings(3).Trim()),
-                                    .NumeroMotor = CStr(IIf(PROCNASA.Funciones.sqlEscape(mStrings(4).Trim()).Length <= 17, PROCNASA.Funciones.sqlEscape(mStrings(4).Trim()), PROCNASA.Funciones.sqlEscape(mStrings(4).Trim()).Substring(0, 17))),
+                                    .NumeroMotor = CStr(If(PROCNASA.Funciones.sqlEscape(mStrings(4).Trim()).Length <= 17, PROCNASA.Funciones.sqlEscape(mStrings(4).Trim()), PROCNASA.Funciones.sqlEscape(mStrings(4).Trim()).Substring(0, 17))),
                                     .ClaveVehicular = PROCNASA.Funciones.sqlEscape(mStrings(5).Trim()),
                                     .Modelo = PROCNASA.Funciones.sqlEscape(mStrings(6).Trim()),
                                     .NIV = String.Empty, 'No se importa este campo.
