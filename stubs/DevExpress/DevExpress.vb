@@ -273,10 +273,14 @@ Namespace DevExpress.XtraLayout
       If Root Is Nothing Then Return
       For Each item In Root.Items.OfType(Of LayoutControlItem)().Where(Function(i) i.Control IsNot Nothing)
         Dim distance = If(item.TextToControlDistance >= 0, item.TextToControlDistance, Root.OptionsItemText.TextToControlDistance)
-        Dim textWidth = If(item.TextVisible, item.TextSize.Width + distance, 0)
         Dim x = Root.Location.X + item.Location.X + 10
         Dim y = Root.Location.Y + item.Location.Y + 10
-        If item.TextVisible Then Controls.Add(New Label With {.Text = item.Text, .Location = New Point(x, y + 3), .AutoSize = True, .Name = item.Name & "Label"})
+        Dim textWidth = 0
+        If item.TextVisible Then
+          Dim caption As New Label With {.Text = item.Text, .Location = New Point(x, y + 3), .AutoSize = True, .Name = item.Name & "Label"}
+          Controls.Add(caption)
+          textWidth = Math.Max(item.TextSize.Width, caption.PreferredWidth) + distance
+        End If
         item.Control.Location = New Point(x + textWidth, y)
         item.Control.Width = Math.Max(20, item.Size.Width - textWidth)
       Next
