@@ -60,6 +60,18 @@ Public Class CardDatabaseTests
         Assert.Equal(CardDatabase, saved.BddName)
         Assert.Equal("D", saved.TipoMovimiento)
         Assert.Equal(3, saved.BancoCajaDeposito)
+
+        Using r As New Robot(Connection(SqlServerFixture.Password),
+                             Sub(f)
+                                 Robot.Choose(f, "ComboBox_BancoDeposito", 1)
+                                 Robot.Click(f, "SaveSimpleButton")
+                             End Sub)
+            Dim option_ As New CLS_OptionMenu("AB")
+            option_.PerformOption()
+            Assert.Equal("Información grabada correctamente.", r.Messages.Last())
+        End Using
+        Assert.Equal(1, CLS_ConfigDineroElectronicoDAL.GetEntityObject().BancoCajaDeposito)
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM " & LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.Functions.GetHeaderTableName(CLS_ConfigDineroElectronicoDAL.BookName))))
     End Sub
 
     <Fact>
