@@ -52,14 +52,7 @@ Public Class frmDE_CalculoPuntosXML
                 Exit Sub
             End If
             Dim Tarjeta As String = TarjetaDEClienteTextEdit.Text.Trim
-            If Tarjeta = "" Then
-                MessageBox.Show("Favor de ingresar un número de Tarjeta de Dinero Electrónico.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Sub
-            End If
-            If New CLS_ConsultaSaldoDEbal().NombreClienteTarjeta(Tarjeta) Is Nothing Then
-                MessageBox.Show("La Tarjeta " & Tarjeta & " no existe o no tiene cliente asignado.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Sub
-            End If
+            If Not TarjetaConCliente(Tarjeta) Then Exit Sub
             Dim CreditoBAL As New CLS_CargaAybChequeBAL With {.ConnectionString = CONFIG.CONN_STRING_BOOK}
             If CreditoBAL.CreditoSaldo(Tarjeta, Comprobante.PuntoVenta, Comprobante.NumReferencia, Puntos) = 1 Then
                 GuardaDocumentoPuntos("DE_Ventas", Comprobante, Tarjeta, Puntos)

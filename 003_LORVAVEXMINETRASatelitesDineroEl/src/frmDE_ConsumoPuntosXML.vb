@@ -36,17 +36,9 @@ Public Class frmDE_ConsumoPuntosXML
                 Exit Sub
             End If
             Dim Tarjeta As String = TarjetaDEClienteTextEdit.Text.Trim
-            If Tarjeta = "" Then
-                MessageBox.Show("Favor de ingresar un número de Tarjeta de Dinero Electrónico.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Sub
-            End If
-            Dim ConsultaSaldoBAL As New CLS_ConsultaSaldoDEbal
-            If ConsultaSaldoBAL.NombreClienteTarjeta(Tarjeta) Is Nothing Then
-                MessageBox.Show("La Tarjeta " & Tarjeta & " no existe o no tiene cliente asignado.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Sub
-            End If
+            If Not TarjetaConCliente(Tarjeta) Then Exit Sub
             Dim Puntos As Double = Comprobante.totImporte
-            Dim Saldo As Double = ConsultaSaldoBAL.ConsultaSaldo(Tarjeta)
+            Dim Saldo As Double = New CLS_ConsultaSaldoDEbal().ConsultaSaldo(Tarjeta)
             If Saldo = 0 Or Saldo < Puntos Then
                 MessageBox.Show("Saldo de Dinero Electrónico Insuficiente.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub

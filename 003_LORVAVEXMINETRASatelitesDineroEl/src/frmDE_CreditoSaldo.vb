@@ -23,10 +23,7 @@ Public Class frmDE_CreditoSaldo
                 Exit Sub
             End If
             Dim Tarjeta As String = TarjetaDEClienteTextEdit.Text.Trim
-            If New CLS_ConsultaSaldoDEbal().NombreClienteTarjeta(Tarjeta) Is Nothing Then
-                MessageBox.Show("La Tarjeta " & Tarjeta & " no existe o no tiene cliente asignado.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Sub
-            End If
+            If Not TarjetaConCliente(Tarjeta) Then Exit Sub
             Dim Monto As Double = CDbl(MontoCreditoTextBox.Text)
             If Monto <= 0 Then
                 MessageBox.Show("El monto debe ser mayor a cero.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)

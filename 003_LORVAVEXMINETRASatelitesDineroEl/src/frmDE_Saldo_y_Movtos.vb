@@ -20,17 +20,9 @@ Public Class frmDE_Saldo_y_Movtos
         Me.Cursor = Cursors.WaitCursor
         Try
             Dim Tarjeta As String = TarjetaDEClienteTextEdit.Text.Trim
-            If Tarjeta = "" Then
-                MessageBox.Show("Favor de ingresar un número de Tarjeta de Dinero Electrónico.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Sub
-            End If
+            If Not TarjetaConCliente(Tarjeta) Then Exit Sub
             Dim ConsultaSaldoBAL As New CLS_ConsultaSaldoDEbal
-            Dim Nombre As String = ConsultaSaldoBAL.NombreClienteTarjeta(Tarjeta)
-            If Nombre Is Nothing Then
-                MessageBox.Show("La Tarjeta " & Tarjeta & " no existe o no tiene cliente asignado.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Sub
-            End If
-            NombreClienteTextBox.Text = Nombre
+            NombreClienteTextBox.Text = ConsultaSaldoBAL.NombreClienteTarjeta(Tarjeta)
             SaldoTextBox.Text = ConsultaSaldoBAL.ConsultaSaldo(Tarjeta).ToString("N2")
             If MuestraMovtos Then MovimientosDataGridView.DataSource = ConsultaSaldoBAL.MovimientosTarjeta(Tarjeta)
         Catch ex As Exception
