@@ -39,10 +39,7 @@ Public Class Frm_SendToDineroWeb
             Next
             Cliente.Close()
             MessageBox.Show("Facturas transmitidas: " & dtFacturas.Rows.Count & ".", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-        Catch ex As CommunicationException
-            Cliente.Abort()
-            MessageBox.Show("No se pudo conectar con el concentrador de Dinero Electrónico: " & ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-        Catch ex As TimeoutException
+        Catch ex As Exception When TypeOf ex Is CommunicationException OrElse TypeOf ex Is TimeoutException
             Cliente.Abort()
             MessageBox.Show("No se pudo conectar con el concentrador de Dinero Electrónico: " & ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception

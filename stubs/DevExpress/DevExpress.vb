@@ -64,12 +64,7 @@ Namespace DevExpress.Utils
       container.Add(Me)
     End Sub
 
-    Public Property ImageStream As ImageCollectionStreamer
-      Get
-        Dim streamer As New ImageCollectionStreamer
-        streamer.Images.AddRange(Images)
-        Return streamer
-      End Get
+    Public WriteOnly Property ImageStream As ImageCollectionStreamer
       Set(value As ImageCollectionStreamer)
         Images.Clear()
         If value IsNot Nothing Then Images.AddRange(value.Images)

@@ -527,7 +527,6 @@ End Namespace
 Namespace LORVAVEX.MINETRA.SinfCore.BusinessLayer
   Public Class CLS_ConfigGralInfo
     Public Property Id As Integer
-    Public Property RFC As String = ""
   End Class
 
   ''' <summary>The accounting module's general configuration.</summary>

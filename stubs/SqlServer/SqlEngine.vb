@@ -56,26 +56,23 @@ Public Class SqlEngine
     Public ReadOnly Types As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
   End Class
 
-  Private Shared ReadOnly Registered As Boolean = RegisterFunctions()
   Private ReadOnly m_Connection As SqliteConnection
   Private m_TranCount As Integer
   Private m_Identity As Object = DBNull.Value
   Private m_RowCount As Long
   Private m_Depth As Integer
 
+  Shared Sub New()
+    SqliteFunction.RegisterFunction(GetType(TsqlAdd))
+  End Sub
+
   Public Sub New(databaseFile As String)
-    Dim unused = Registered
     m_Connection = New SqliteConnection("Data Source=" & databaseFile & ";Version=3;")
     m_Connection.Open()
     Run("PRAGMA busy_timeout=30000")
     Run("PRAGMA journal_mode=WAL")
     Run("CREATE TABLE IF NOT EXISTS sysobjects (id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT COLLATE NOCASE, xtype TEXT, type TEXT, definition TEXT, crdate TEXT)")
   End Sub
-
-  Private Shared Function RegisterFunctions() As Boolean
-    SqliteFunction.RegisterFunction(GetType(TsqlAdd))
-    Return True
-  End Function
 
   Private Sub Run(sql As String)
     Using cmd As New SqliteCommand(sql, m_Connection)
@@ -299,8 +296,8 @@ Public Class SqlEngine
       End If
       scope.Values(p.VariableName.Value) = Coerce(value, type)
     Next
+    If m_Depth >= 32 Then Throw New SqlError(217, "Maximum stored procedure nesting level exceeded (limit 32).")
     m_Depth += 1
-    If m_Depth > 32 Then m_Depth = 0 : Throw New SqlError(217, "Maximum stored procedure nesting level exceeded (limit 32).")
     Try
       For Each statement In body.StatementList.Statements
         Execute(statement, text, scope, results)
