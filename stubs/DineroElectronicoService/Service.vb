@@ -101,6 +101,7 @@ Public Class Service
     Dim envelope As New XDocument(New XElement(Soap + "Envelope", New XAttribute(XNamespace.Xmlns + "s", Soap), New XElement(Soap + "Body", body)))
     Dim bytes = Encoding.UTF8.GetBytes(envelope.ToString(SaveOptions.DisableFormatting))
     context.Response.StatusCode = status
+    context.Response.KeepAlive = False
     context.Response.ContentType = "text/xml; charset=utf-8"
     context.Response.OutputStream.Write(bytes, 0, bytes.Length)
     context.Response.Close()
