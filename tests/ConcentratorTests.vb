@@ -1,4 +1,7 @@
+Imports System.Configuration
 Imports System.IO
+Imports System.Net
+Imports System.ServiceModel.Configuration
 Imports LORVAVEX.MINETRA.Satelites.DineroElectronico.Utilities
 Imports LORVAVEX.PROCNASA.DataAccess
 Imports LORVAVEX.PROCNASA.GLOBAL
@@ -7,11 +10,17 @@ Imports Xunit
 ''' <summary>Option AC: the imported invoices go to the electronic-money concentrator.</summary>
 <Collection("Sql")>
 Public Class ConcentratorTests
-    Private Const Address As String = "http://127.0.0.1:18733/DineroElectronicoService/"
+    Private ReadOnly Address As String
     Private ReadOnly Sql As SqlServerFixture
 
     Public Sub New(sql As SqlServerFixture)
         Me.Sql = sql
+        ' The concentrator on a free port of this machine, so that runs side by side do not share one: App.config's endpoint points at it.
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Address = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port & "/DineroElectronicoService/"
+        probe.Stop()
+        CType(ConfigurationManager.GetSection("system.serviceModel/client"), ClientSection).Endpoints(0).Address = New Uri(Address)
         Dim database = NewSystem(sql, installed:=False)
         RunScript(sql, database, "002_LORVAVEXMINETRASatelitesFacturak/src/Database/Interfaces.sql")
         For Each folio In {"101", "102"}

@@ -30,14 +30,22 @@ Public Class Frm_SendToDineroWeb
         Me.Cursor = Cursors.WaitCursor
         Dim Cliente As New DineroElectronicoServiceClient()
         Try
-            For Each Row As DataRow In dtFacturas.Rows
-                Dim Comprobante As New CLS_ComprobanteInfo With {.PuntoVenta = Row("Serie").ToString, .NumReferencia = CLng(Val(Row("NoFacturaFolio").ToString)),
-                    .FhaEmision = CDate(Row("Fecha")), .FhaEntrada = CDate(Row("Fecha")), .FhaSalida = CDate(Row("Fecha")), .NombreHuesp = Row("ReceptorRazonSocial").ToString,
-                    .totSinImpuestos = CDec(Row("SubTotal")), .totDescuento = CDec(Row("DescuentoImporte")), .IVA = CDec(Row("IvaImporte")),
-                    .ISH = CDec(Row("IshImporte")), .totImporte = CDec(Row("TotalFactura"))}
-                Row("Respuesta") = Cliente.SaveFacturaToDineroElectronico(SerializeConprobante(Comprobante)).ToString
-            Next
-            Cliente.Close()
+            ' Mono's HTTP client hands the rest of a call to the caller's synchronization context: on this UI thread,
+            ' which waits for the answer, the call would hang until its timeout. The calls are made without one.
+            Dim Contexto = Threading.SynchronizationContext.Current
+            Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+            Try
+                For Each Row As DataRow In dtFacturas.Rows
+                    Dim Comprobante As New CLS_ComprobanteInfo With {.PuntoVenta = Row("Serie").ToString, .NumReferencia = CLng(Val(Row("NoFacturaFolio").ToString)),
+                        .FhaEmision = CDate(Row("Fecha")), .FhaEntrada = CDate(Row("Fecha")), .FhaSalida = CDate(Row("Fecha")), .NombreHuesp = Row("ReceptorRazonSocial").ToString,
+                        .totSinImpuestos = CDec(Row("SubTotal")), .totDescuento = CDec(Row("DescuentoImporte")), .IVA = CDec(Row("IvaImporte")),
+                        .ISH = CDec(Row("IshImporte")), .totImporte = CDec(Row("TotalFactura"))}
+                    Row("Respuesta") = Cliente.SaveFacturaToDineroElectronico(SerializeConprobante(Comprobante)).ToString
+                Next
+                Cliente.Close()
+            Finally
+                Threading.SynchronizationContext.SetSynchronizationContext(Contexto)
+            End Try
             MessageBox.Show("Facturas transmitidas: " & dtFacturas.Rows.Count & ".", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception When TypeOf ex Is CommunicationException OrElse TypeOf ex Is TimeoutException
             Cliente.Abort()
