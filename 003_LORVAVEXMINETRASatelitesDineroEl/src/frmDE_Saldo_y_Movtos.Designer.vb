@@ -50,8 +50,8 @@ Partial Class frmDE_Saldo_y_Movtos
         '
         'ClientPanel
         '
-        Me.ClientPanel.Controls.Add(Me.PanelControl1)
         Me.ClientPanel.Controls.Add(Me.MovimientosDataGridView)
+        Me.ClientPanel.Controls.Add(Me.PanelControl1)
         Me.ClientPanel.Location = New System.Drawing.Point(0, 131)
         Me.ClientPanel.Size = New System.Drawing.Size(640, 298)
         Me.PanelControl1.Controls.Add(Me.LayoutControl1)

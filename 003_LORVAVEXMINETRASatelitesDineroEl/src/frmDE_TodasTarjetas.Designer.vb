@@ -46,8 +46,8 @@ Partial Class frmDE_TodasTarjetas
         '
         'ClientPanel
         '
-        Me.ClientPanel.Controls.Add(Me.PanelControl1)
         Me.ClientPanel.Controls.Add(Me.TarjetasDataGridView)
+        Me.ClientPanel.Controls.Add(Me.PanelControl1)
         Me.ClientPanel.Location = New System.Drawing.Point(0, 131)
         Me.ClientPanel.Size = New System.Drawing.Size(640, 298)
         Me.PanelControl1.Controls.Add(Me.LayoutControl1)
