@@ -3,8 +3,6 @@ Imports System.IO
 Imports System.Net
 Imports System.ServiceModel.Configuration
 Imports LORVAVEX.MINETRA.Satelites.DineroElectronico.Utilities
-Imports LORVAVEX.PROCNASA.DataAccess
-Imports LORVAVEX.PROCNASA.GLOBAL
 Imports Xunit
 
 ''' <summary>Option AC: the imported invoices go to the electronic-money concentrator.</summary>
@@ -23,10 +21,7 @@ Public Class ConcentratorTests
         CType(ConfigurationManager.GetSection("system.serviceModel/client"), ClientSection).Endpoints(0).Address = New Uri(Address)
         Dim database = NewSystem(sql, installed:=False)
         RunScript(sql, database, "002_LORVAVEXMINETRASatelitesFacturak/src/Database/Interfaces.sql")
-        For Each folio In {"101", "102"}
-            SqlHelper.ExecuteNonQuery("INSERT INTO FacturaEncabezado (Serie, NoFacturaFolio, Fecha, ReceptorRazonSocial, SubTotal, DescuentoImporte, IvaImporte, IshImporte, TotalFactura) " &
-                                      "VALUES ('HOT', '" & folio & "', GETDATE(), 'Huésped " & folio & "', 100, 0, 16, 3, 119)", CONFIG.SystemConnectionString)
-        Next
+        RunScript(sql, database, "stubs/SampleData/Facturas.sql")
     End Sub
 
     <Fact>
@@ -37,9 +32,9 @@ Public Class ConcentratorTests
             Assert.Equal({"Facturas transmitidas: 2."}, r.Messages)
             Assert.Equal(2, service.Invoices.Rows.Count)
             Dim second = DeserializeConprobante(CStr(service.Invoices.Rows(1)("Comprobante")))
-            Assert.Equal(102L, second.NumReferencia)
-            Assert.Equal("Huésped 102", second.NombreHuesp)
-            Assert.Equal(119D, second.totImporte)
+            Assert.Equal(1002L, second.NumReferencia)
+            Assert.Equal("Luis Gómez", second.NombreHuesp)
+            Assert.Equal(535.5D, second.totImporte)
         End Using
     End Sub
 
