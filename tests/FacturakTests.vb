@@ -34,6 +34,15 @@ Public Class FacturakTests
     End Sub
 
     <Fact>
+    Public Sub DicasReportsAUsedVehicleItCannotRead()
+        File.WriteAllText(Path.Combine(Input, "Dicas", "FACTURA123.USD"), "|3VW1K1AJ5EM000001|VW|Sedan|ABC123|1234567|2014|3456-7890123|sin fecha|240|150000|120000|130000")
+        Program.Import("Dicas", Path.Combine(Input, "Dicas"))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM FacturaVehiculoUsado")))
+        Assert.True(CInt(Scalar("SELECT COUNT(*) FROM " & CLS_MAESTRA_Header("BitacoraInterfaseAlpha") & " WHERE Message LIKE 'Error en importación:%'")) > 0)
+        Assert.True(File.Exists(Path.Combine(Input, "Dicas", "FACTURA123.USD")))
+    End Sub
+
+    <Fact>
     Public Sub FenmerenReportsAMalformedFileAndImportsTheNext()
         Program.Import("Fenmeren", Path.Combine(Input, "Fenmeren"))
         Assert.Equal(1, Count("Serie = 'FAB' AND NoFacturaFolio = '124'"))
@@ -49,9 +58,13 @@ Public Class FacturakTests
 
     <Fact>
     Public Sub SoldeniaImportsTheSale()
+        ' A second sale whose last line is not the amount.
+        Dim sale = File.ReadAllText(Path.Combine(Input, "Soldenia", "VENTA1.txt"))
+        File.WriteAllText(Path.Combine(Input, "Soldenia", "VENTA2.txt"), sale.Replace("total;116.00", "total;58.00").Replace("codigo;P1", "codigo;P2").Replace("cvta;X" & vbLf & "importe;100.00", "importe;50.00" & vbLf & "cvta;Y"))
         Program.Import("Soldenia", Path.Combine(Input, "Soldenia"))
         Assert.Equal(1, Count("ReceptorRazonSocial = 'PUBLICO EN GENERAL' AND TotalFactura = 116 AND IvaImporte = 16"))
         Assert.Equal(100D, CDec(Scalar("SELECT Importe FROM FacturaDetalle WHERE Codigo = 'P1'")))
+        Assert.Equal(50D, CDec(Scalar("SELECT Importe FROM FacturaDetalle WHERE Codigo = 'P2'")))
     End Sub
 
     <Fact>
@@ -83,6 +96,13 @@ Public Class FacturakTests
         Dim detail = loaded.Single(Function(m) m.BookOrigen = "VentasDet")
         Assert.Equal({"CODIGO", "CANT", "PRECIO"}, detail.Detalle.Select(Function(d) d.CampoOrigen))
         Assert.Equal("PRECIO", mappings.GetEntityObject(detail.ID).Detalle.Last().CampoOrigen)
+
+        ' The same source book under another product, in a text without a final line feed.
+        Dim import = GetType(CLS_FieldsImport_BAL).GetMethod("ImportarCSVsABookDeEquivalencias", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        import.Invoke(mappings, {"Producto,BookOrigen,BookDestino,CampoOrigen,CampoDestino,TipoCampo,Parametro" & vbLf &
+                                 "Guardata,VentasDet,eFact_Invoice,CODIGO,Codigo,TEXTO," & vbLf & "Otro,VentasDet,eFact_Invoice,SKU,Codigo,TEXTO,"})
+        Assert.Equal({"CODIGO"}, mappings.GetFieldsByProduct("Guardata").Single().Detalle.Select(Function(d) d.CampoOrigen))
+        Assert.Equal({"SKU"}, mappings.GetFieldsByProduct("Otro").Single().Detalle.Select(Function(d) d.CampoOrigen))
     End Sub
 
     <Fact>

@@ -72,14 +72,14 @@ Public Class CLS_FieldsImport_BAL
             ' Removing carriage returns first lets files with CRLF and LF line endings both split
             ' on LF. Every comma splits a field, so values cannot contain commas, even inside
             ' quotes.
-            Dim ColumnasCSV() As String = FileContent.Replace(ControlChars.Cr, String.Empty).Split(ControlChars.Lf)
+            Dim ColumnasCSV() As String = FileContent.Replace(ControlChars.Cr, String.Empty).TrimEnd(ControlChars.Lf).Split(ControlChars.Lf)
             Dim Cabecera As String() = ColumnasCSV(0).Split(","c)
             For Each strColumnName As String In Cabecera
                 dtEquivalencias.Columns.Add(New DataColumn() With {.ColumnName = strColumnName, .DataType = GetType(String)})
             Next
-            ' Row 0 is the header. The last element of the split is never read; when the text ends
-            ' with a line feed, that element is the empty piece after it.
-            For fila As Integer = 1 To ColumnasCSV.Length - 2
+            ' Row 0 is the header. The line feeds that end the text are trimmed before the split,
+            ' so the last element is the last data row, with or without a final line feed.
+            For fila As Integer = 1 To ColumnasCSV.Length - 1
                 LineaMala = fila
                 Dim array() As String = ColumnasCSV(fila).Split(","c)
                 Dim dr As DataRow = dtEquivalencias.NewRow
@@ -142,9 +142,9 @@ Public Class CLS_FieldsImport_BAL
                     info.BookDestinoInterno = mae.GetHeaderTableName(dr("BookDestino").ToString)
                 End If
                 info.Detalle = New List(Of CLS_FieldsImportDetail_Info)
-                ' Detail rows are matched on BookOrigen alone. If the same BookOrigen appears
-                ' under two products or destinations, each header receives the fields of both.
-                Dim drs As DataRow() = dt.Select(String.Format("BookOrigen = '{0}'", dr("BookOrigen").ToString()))
+                ' Detail rows are matched on the header's Producto, BookOrigen and BookDestino, so a
+                ' BookOrigen under two products or destinations gives each header only its own fields.
+                Dim drs As DataRow() = dt.Select(String.Format("Producto = '{0}' AND BookOrigen = '{1}' AND BookDestino = '{2}'", dr("Producto").ToString(), dr("BookOrigen").ToString(), dr("BookDestino").ToString()))
                 For Each drd As DataRow In drs
                     infoDet = New CLS_FieldsImportDetail_Info()
                     infoDet.CampoOrigen = drd.Item("CampoOrigen").ToString

@@ -84,8 +84,10 @@ Namespace DataLayer.Interfaces
                                             ' All three files are read as UTF-7, so the export
                                             ' must use the same encoding or non-ASCII characters
                                             ' will read differently.
-                                            Dim mFileEncabezado As StreamReader = New StreamReader(EncabezadoFile, System.Text.Encoding.UTF7)
-                                            Dim mFileDetalle As StreamReader = New StreamReader(DetalleFile, System.Text.Encoding.UTF7)
+                                            ' Using closes both readers also when a short header
+                                            ' or detail line throws before the Close calls.
+                                            Using mFileEncabezado As StreamReader = New StreamReader(EncabezadoFile, System.Text.Encoding.UTF7),
+                                                  mFileDetalle As StreamReader = New StreamReader(DetalleFile, System.Text.Encoding.UTF7)
 
                                             If mFileEncabezado IsNot Nothing Then
                                                 Dim mStrings As String()
@@ -533,6 +535,9 @@ Namespace DataLayer.Interfaces
 
                                                     ' The header and all its items are sent as one batch
                                                     ' inside one transaction.
+                                                    ' XACT_ABORT rolls back the whole invoice when any
+                                                    ' statement fails, not only the last one.
+                                                    SqlTranString.AppendLine("set xact_abort on;")
                                                     SqlTranString.AppendLine("begin tran;")
                                                     SqlTranString.Append(sqlEncabezado.ToString())
                                                     SqlTranString.AppendLine("if @@error = 0")
@@ -604,6 +609,7 @@ Namespace DataLayer.Interfaces
                                                     End Try
                                                 End If
                                             End If
+                                            End Using
                                         Else
                                             Throw New Exception("No encontré la tabla de detalle.")
                                         End If
@@ -661,8 +667,9 @@ Namespace DataLayer.Interfaces
         ''' <summary>
         ''' Reads the single used-vehicle record of a .USD file and inserts it linked to the header
         ''' id and to the book of the given series. The record needs at least 13 fields, with index
-        ''' 0 not read. Any error inside the Try inserts nothing. The function returns 0 in every
-        ''' case, and the caller does not use the result.
+        ''' 0 not read. Any error inside the Try inserts nothing and goes on to the per-file handler
+        ''' in ImportDocuments, which reports it and leaves the files in place. The function returns
+        ''' 0, and the caller does not use the result.
         ''' </summary>
         Private Function ImportComplementoAutosUsados(ComplementoFile As String, Serie As String, EncabezadoId As Integer) As Integer
             Dim daoSerie As CLS_SerieDAO
@@ -717,7 +724,7 @@ Namespace DataLayer.Interfaces
                     End If
                 End If
             Catch ex As Exception
-                Return 0
+                Throw
             End Try
 
             Return 0

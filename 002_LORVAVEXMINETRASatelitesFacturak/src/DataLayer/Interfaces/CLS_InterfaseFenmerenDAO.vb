@@ -31,9 +31,8 @@ Public Class CLS_InterfaseFenmerenDAO
         Try
             If gSystemConfig IsNot Nothing Then
                 If Not String.IsNullOrEmpty(gSystemConfig.InputDirectory) Then
-                    ' Declared outside the file loop, so it keeps the folder of the last file that
-                    ' reached the move step until reassigned; before the first such file it is
-                    ' empty. The error handler receives whatever it holds at that moment.
+                    ' The folder the error handler takes the failed files from: the input folder
+                    ' until the file's set has been moved to its series folder.
                     Dim destinationDirectory As String = ""
                     ' The "*.dig" pattern can also return longer extensions that start with "dig";
                     ' the extension check below keeps only an exact .dig, in any letter case.
@@ -41,6 +40,7 @@ Public Class CLS_InterfaseFenmerenDAO
                     If mFiles IsNot Nothing AndAlso mFiles.Length > 0 Then
                         For Each mFileName As String In mFiles
                             Dim fTXT As FileInfo = New FileInfo(mFileName)
+                            destinationDirectory = gSystemConfig.InputDirectory
                             Dim mHeaderStream As StreamReader = Nothing
                             Dim mFileStream As StreamReader = Nothing
                             Dim mFileComStream As StreamReader = Nothing

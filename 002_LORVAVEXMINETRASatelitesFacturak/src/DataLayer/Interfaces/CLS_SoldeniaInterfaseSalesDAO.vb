@@ -36,6 +36,10 @@ Namespace DataLayer.Interfaces
                             For Each sFileName As String In PathsList
                                 Dim fileInfo As New System.IO.FileInfo(sFileName)
                                 Dim file As System.IO.StreamReader = Nothing
+                                ' Each file starts with no invoice of its own, and until it is moved
+                                ' the error handler takes it from the input folder.
+                                Factura = Nothing
+                                InputPath = gSystemConfig.InputDirectory
                                 Try
                                     ' A three-letter pattern such as "*.txt" also matches longer
                                     ' extensions like ".txtx" in Directory.GetFiles, so the exact
@@ -242,10 +246,9 @@ Namespace DataLayer.Interfaces
                     TipoRegistro = Mid(FileRow, 2, Len(FileRow) - 2).ToLower()
                 End If
             End While
-            ' Each pass handles the line already held in FileRow and then reads the next one. The
-            ' last line of the file is therefore never handled inside the loop; it is taken up
-            ' after the loop.
-            While Not HeaderFileStream.EndOfStream
+            ' Each pass handles the line already held in FileRow and then reads the next one, until
+            ' ReadLine returns Nothing past the file's last line.
+            While FileRow IsNot Nothing
                 If Not FileRow.Substring(1, 1) = "[" And Not FileRow.Substring(FileRow.Length - 1, 1) = "]" Then
                     Campos = FileRow.Split(";")
                     ' Unrecognised field names are ignored. Any bracket line starts a new detail
@@ -276,12 +279,6 @@ Namespace DataLayer.Interfaces
                 End If
                 FileRow = HeaderFileStream.ReadLine
             End While
-
-            ' The file's last line always sets the Importe of the last detail row, whatever its
-            ' field name. If the file has no "[concepto]" section, DetailRow is still Nothing here
-            ' and this throws.
-            Campos = FileRow.Split(";")
-            DetailRow.Importe = GetDecimalValue(Campos, 1)
 
             Return 0
         End Function
