@@ -77,17 +77,24 @@ Public Class CardDatabaseTests
     <Fact>
     Public Sub DepositWritesOneMovementForTheCardAndAdvancesTheFolio()
         Configure()
-        Using r As New Robot(Sub(f)
-                                 Robot.Type(f, "NumTarjetaTextEdit", "7519359713648046")
-                                 CType(Robot.Find(f, "SpinEdit1"), NumericUpDown).Value = 150.5D
-                                 Robot.Click(f, "SaveSimpleButton")
-                             End Sub)
-            Dim option_ As New CLS_OptionMenu("AA")
-            option_.PerformOption()
-            Assert.Equal(2, r.Messages.Count)
-            Assert.StartsWith("Esta usted seguro de aplicar el movimiento", r.Messages(0))
-            Assert.Equal("Movimiento aplicado con éxito.", r.Messages(1))
-        End Using
+        ' On a machine with a decimal comma the amount still reaches the database as 150.5.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Try
+            Using r As New Robot(Sub(f)
+                                     Robot.Type(f, "NumTarjetaTextEdit", "7519359713648046")
+                                     CType(Robot.Find(f, "SpinEdit1"), NumericUpDown).Value = 150.5D
+                                     Robot.Click(f, "SaveSimpleButton")
+                                 End Sub)
+                Dim option_ As New CLS_OptionMenu("AA")
+                option_.PerformOption()
+                Assert.Equal(2, r.Messages.Count)
+                Assert.StartsWith("Esta usted seguro de aplicar el movimiento", r.Messages(0))
+                Assert.Equal("Movimiento aplicado con éxito.", r.Messages(1))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Dim rows = Movimientos()
         Assert.Equal(1, rows.Rows.Count)
         Assert.Equal(102, CInt(rows.Rows(0)("idCuenta")))

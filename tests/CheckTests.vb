@@ -1,3 +1,5 @@
+Imports System.IO
+Imports System.IO.Pipes
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 Imports LORVAVEX.MINETRA.Satelites.DineroElectronico.BussinesLayer
 Imports LORVAVEX.PROCNASA.DataAccess
@@ -59,5 +61,24 @@ Public Class CheckTests
         Dim again As New CLS_ChkDE_BAL()
         again.ExecuteAssemblyBookStructure()
         Assert.Equal(before, Counts())
+    End Sub
+
+    <Fact>
+    Public Sub TheTicketSubsetIsNotCreatedWithoutItsReport()
+        NewSystem(Sql, installed:=False)
+        Assert.Null(New LORVAVEX.MINETRA.Satelites.DineroElectronico.BusinessLayer.CLS_SUBSETSBAL().SUBSET_TICKET())
+    End Sub
+
+    ''' <summary>The program's own App.config names 127.0.0.1,14330, where no SQL Server listens while the tests run.</summary>
+    <Fact>
+    Public Sub UnattendedCheckThatFailsEndsWithAnErrorCode()
+        Using pipe As New NamedPipeServerStream(LORVAVEX.MINETRA.Satelites.DineroElectronico.Classes.CLS_OptionMenu.Server)
+            Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DineroElectronico.exe")
+            Using check = Process.Start(New ProcessStartInfo("mono", """" & exe & """ CHKAUTO") With {.UseShellExecute = False})
+                Assert.True(pipe.WaitForConnectionAsync().Wait(60000))
+                Assert.True(check.WaitForExit(60000))
+                Assert.Equal(1, check.ExitCode)
+            End Using
+        End Using
     End Sub
 End Class

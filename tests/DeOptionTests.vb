@@ -218,6 +218,21 @@ Public Class DeOptionTests
     End Sub
 
     <Fact>
+    Public Sub OutsideTheProcessingPeriodNothingIsPostedNorKept()
+        WriteInvoice(82, Ana, 200)
+        Run("DE_ConsumoPuntos", New Robot(Sub(f) Robot.Click(f, "btnGuardar")), "XMLfactura82.xml")
+        LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery("UPDATE CLS_ProjectVariableInfo SET NumeroValue = " & (Now.Month Mod 12 + 1) & " WHERE Name = 'MesProceso'", LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
+        Dim before = Polizas()
+        Dim r = Run("DE_AYBCargo", New Robot(Consumo(Ana, "REST99", "15", "10")))
+        Assert.Equal({"No se pudo registrar el Cargo del Consumo, favor de verificar."}, r.Messages)
+        r = Run("DE_CancelaConsumoPuntos", New Robot(), "1", "200")
+        Assert.Equal("Aviso: No se pudo conectar con DE, favor de verificar.", r.Messages.Last())
+        Assert.Equal(before, Polizas())
+        Assert.Equal(800, Balance(Ana))
+        Assert.Equal(1, New CLS_Book().GetLastAssignedDocumentNumber("DE_UsoPuntos"))
+    End Sub
+
+    <Fact>
     Public Sub PointsPaymentAboveTheBalanceIsRefused()
         WriteInvoice(81, Ana, 1500)
         Dim r = Run("DE_ConsumoPuntos", New Robot(Sub(f) Robot.Click(f, "btnGuardar")), "XMLfactura81.xml")

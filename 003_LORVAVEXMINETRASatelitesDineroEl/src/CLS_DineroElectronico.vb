@@ -51,9 +51,10 @@ Public Class CLS_DineroElectronicoDAL
     Public Shared Function SaveDeposito(ByVal idCuenta As Integer, ByVal cantidad As Double, ByVal idDepositoBanco As Integer, ByVal DineroElectronicoInfo As CLS_ConfigDineroElectronicoInfo) As Integer
         Try
             ' The insert, the num_doc update and the folio increment are sent as one batch
-            ' between BEGIN TRAN and COMMIT TRAN.
-            Dim SQLString As String = "BEGIN TRAN;"
-            SQLString += "INSERT INTO eMovimiento (cve_bloq, fha_alta, usuario, actualizado, numdocpadre, blqpadre, cont_enc, referencia, idCuenta, Deposito, IdBancoDeposito) VALUES ('33', getdate(), 'INTERFASE', 0, 0, 0, 1,'SALDO','" & idCuenta & "'," & cantidad & "," & idDepositoBanco & ");"
+            ' between BEGIN TRAN and COMMIT TRAN; with XACT_ABORT an error in any of them rolls
+            ' back all three. The amount is written with a decimal point whatever the culture.
+            Dim SQLString As String = "SET XACT_ABORT ON;BEGIN TRAN;"
+            SQLString += "INSERT INTO eMovimiento (cve_bloq, fha_alta, usuario, actualizado, numdocpadre, blqpadre, cont_enc, referencia, idCuenta, Deposito, IdBancoDeposito) VALUES ('33', getdate(), 'INTERFASE', 0, 0, 0, 1,'SALDO','" & idCuenta & "'," & cantidad.ToString(Globalization.CultureInfo.InvariantCulture) & "," & idDepositoBanco & ");"
             ' This WHERE clause is not limited to the new row. It covers every eMovimiento row
             ' whose num_doc is positive or null.
             SQLString += "UPDATE eMovimiento SET num_doc = cve_enc WHERE (num_doc > 0 or num_doc is null);"

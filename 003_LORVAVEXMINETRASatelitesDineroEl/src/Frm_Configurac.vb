@@ -106,7 +106,8 @@ DineroElectronicoInfo.TipoMovimiento.Trim = "" Then
         DineroElectronicoInfo.UserName = Me.UserTextEdit.Text
         DineroElectronicoInfo.Password = Me.PasswTextEdit.Text
         ' SelectedValue comes from the num_doc and CveMovimiento columns, so these two values are
-        ' only meaningful after loadCombos has bound the lists.
+        ' only taken after loadCombos has bound the lists; before that the stored ones stay.
+        If Me.ComboBox_BancoDeposito.DataSource Is Nothing Then Exit Sub
         DineroElectronicoInfo.BancoCajaDeposito = Me.ComboBox_BancoDeposito.SelectedValue
         DineroElectronicoInfo.TipoMovimiento = Me.ComboBox_TipoMvto.SelectedValue
     End Sub

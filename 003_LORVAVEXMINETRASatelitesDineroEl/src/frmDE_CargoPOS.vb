@@ -54,6 +54,8 @@ Public Class frmDE_CargoPOS
                 If cargoConsumido = 1 Then
                     MessageBox.Show("Cargo del Consumo registrado correctamente.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Me.Close()
+                Else
+                    MessageBox.Show("No se pudo registrar el Cargo del Consumo, favor de verificar.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             Else
                 MessageBox.Show("Favor de ingresar un número de Tarjeta de Dinero Electrónico.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)

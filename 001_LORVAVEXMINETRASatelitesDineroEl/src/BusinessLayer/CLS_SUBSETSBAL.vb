@@ -162,6 +162,7 @@ Public Class CLS_SUBSETSBAL
                     _subSE.SourceType = 3
                     _subSE.Title = "TICKET"
                 End If
+                If _subSE Is Nothing Then Return Nothing
                 _subSE.Id = _subSB.Save(_subSE)
 
                 ' The button is added only after the save has returned a positive Id, because the
@@ -399,7 +400,8 @@ Public Class CLS_SUBSETSBAL
                 }
             End If
             ' Save runs on every call, so changes to the settings above are written at the next
-            ' start-up.
+            ' start-up. With no record and no template there is nothing to save.
+            If _subSE Is Nothing Then Return Nothing
             _subSE.Id = _subSB.Save(_subSE)
             If _subSE.Id > 0 Then
                 Dim _EntityBO As New InternalBooks.CLS_Button
@@ -554,6 +556,7 @@ Public Class CLS_SUBSETSBAL
                     .Title = "SALDOS"
                 }
             End If
+            If _subSE Is Nothing Then Return Nothing
             _subSE.Id = _subSB.Save(_subSE)
             If _subSE.Id > 0 Then
                 Dim _EntityBO As New InternalBooks.CLS_Button

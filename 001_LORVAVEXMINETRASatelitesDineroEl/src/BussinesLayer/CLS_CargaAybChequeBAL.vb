@@ -75,8 +75,6 @@ Public Class CLS_CargaAybChequeBAL
 
             Dim FechaPoliza As Date = Now
 
-            MesProceso = Now.Month
-            AnioProceso = Now.Year
 
 
             Dim mesAnioMat = validaMesAnioProceso(FechaPoliza)
@@ -253,8 +251,6 @@ Public Class CLS_CargaAybChequeBAL
 
             Dim FechaPoliza As Date = Now
 
-            MesProceso = Now.Month
-            AnioProceso = Now.Year
 
 
             Dim mesAnioMat = validaMesAnioProceso(FechaPoliza)
@@ -402,8 +398,6 @@ Public Class CLS_CargaAybChequeBAL
 
             Dim FechaPoliza As Date = Now
 
-            MesProceso = Now.Month
-            AnioProceso = Now.Year
 
 
             Dim mesAnioMat = validaMesAnioProceso(FechaPoliza)
@@ -552,8 +546,6 @@ Public Class CLS_CargaAybChequeBAL
 
             Dim FechaPoliza As Date = Now
 
-            MesProceso = Now.Month
-            AnioProceso = Now.Year
 
             Dim mesAnioMat = validaMesAnioProceso(FechaPoliza)
 

@@ -166,7 +166,7 @@ Namespace BussinesLayer
 
 
             FieldsDefinition.Add(String.Format("{0},{1},{2},Respuesta BIONE,Texto,L,{3},{4},No,0,No,No,No,No,,Respuesta BIONE,E", 880, 380, "ResultBio", 400, 250))
-            FieldsDefinition.Add(String.Format("{0},{1},{2},Password BIONE,Texto,L,{3},{4},No,0,No,No,No,No,,Password BIONE,E", 880, 380, "PassBio", 400, 250))
+            FieldsDefinition.Add(String.Format("{0},{1},{2},Password BIONE,Texto,L,{3},{4},No,0,No,No,No,No,,Password BIONE,E", 880, 400, "PassBio", 400, 250))
 
             ' Fields are added in list order, so the rows above fix the order of the collection.
             Dim TempFields As New eBOOK.BusinessLayer.CLS_Template_Field_Collection

@@ -157,7 +157,7 @@ Namespace Classes
     Public Const Server As String = "ConnectionServer"
     Private Shared ClientStream As NamedPipeClientStream
     Private Sub PerformCHKAUTO()
-
+      Dim ExitCode As Integer = 1
       Try
         ' Connects to the local pipe named by Server. Connect has no timeout and blocks until the
         ' waiting process has created the pipe. ClientStream is shared so ProgressPerce can write
@@ -170,14 +170,14 @@ Namespace Classes
         ' The handler is attached before the check starts so every percentage is forwarded.
         AddHandler chkBAL.ProgressPercent, AddressOf ProgressPerce
         chkBAL.ExecuteAssemblyBookStructure()
-
+        ExitCode = 0
       Catch ex As Exception
         Throw New Exception(String.Format("PerformCHK: {0}", ex.Message))
       Finally
-        ' Environment.Exit runs on success and on failure, so the process always ends with exit
-        ' code 0 and the exception thrown above never reaches a caller. The waiting process can
-        ' only learn progress from the pipe messages.
-        Environment.Exit(0)
+        ' Environment.Exit runs on success and on failure, so the exception thrown above never
+        ' reaches a caller. The process ends with exit code 0 only when the check completed, and
+        ' with 1 when it failed.
+        Environment.Exit(ExitCode)
       End Try
     End Sub
 
@@ -356,8 +356,8 @@ Namespace Classes
     ''' <summary>
     ''' Reverses a points use. It loads the original DE_UsoPuntos document, saves a copy of its
     ''' header as a new document, and credits the points back to the card. Only if the credit
-    ''' returns 1 is the copy marked Procesado with negative points. The copy is saved before the
-    ''' credit call, so a failed or throwing credit leaves it saved without that update.
+    ''' returns 1 is the copy saved and marked Procesado with negative points, so a failed or
+    ''' throwing credit leaves no copy.
     ''' </summary>
     Private Function Perform_DE_CancelaConsumoPuntos(ByVal idNumDoc_BitacoraPuntoDeVenta As Integer, ByVal puntosAcancelar As Double) As Boolean
 
@@ -411,14 +411,6 @@ Namespace Classes
         totPuntos = puntosAcancelar
 
 
-        Formapago_Book_copia.dtEnc.Rows.Add(FormaPagoDERow)
-        Formapago_Book_copia.Save()
-
-
-        ' This is read after the copy's Save, and the Procesado update below reopens the document
-        ' by this number.
-        Dim NumeroDeDocumentoInterfacesDev As Integer = bookBal.GetLastAssignedDocumentNumber(bookStr)
-
         Dim factura As String = ""
         Dim cadDB As String = ""
         Dim myDB As Integer = 92433
@@ -438,6 +430,12 @@ Namespace Classes
           ' The connection string saved earlier is restored before the book document is reopened,
           ' and only on this success path.
           LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString = cadDB
+          Formapago_Book_copia.dtEnc.Rows.Add(FormaPagoDERow)
+          Formapago_Book_copia.Save()
+
+          ' This is read after the copy's Save, and the Procesado update below reopens the document
+          ' by this number.
+          Dim NumeroDeDocumentoInterfacesDev As Integer = bookBal.GetLastAssignedDocumentNumber(bookStr)
           Dim Formapago_Book2 As New CLS_Book_Document(info)
           Formapago_Book2.SetNumDocto(NumeroDeDocumentoInterfacesDev)
           Formapago_Book2.dtEnc.Rows(0)("Procesado") = True
@@ -486,6 +484,8 @@ Namespace Classes
 
         If res = 1 Then
           MessageBox.Show("Re-Apertura de Cheque registrado correctamente.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Else
+          MessageBox.Show("No se pudo registrar la Re-Apertura de Cheque, favor de verificar.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
 
