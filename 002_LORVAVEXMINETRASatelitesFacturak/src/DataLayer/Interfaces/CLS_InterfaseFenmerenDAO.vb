@@ -31,16 +31,15 @@ Public Class CLS_InterfaseFenmerenDAO
         Try
             If gSystemConfig IsNot Nothing Then
                 If Not String.IsNullOrEmpty(gSystemConfig.InputDirectory) Then
-                    ' The folder the error handler takes the failed files from: the input folder
-                    ' until the file's set has been moved to its series folder.
-                    Dim destinationDirectory As String = ""
                     ' The "*.dig" pattern can also return longer extensions that start with "dig";
                     ' the extension check below keeps only an exact .dig, in any letter case.
                     Dim mFiles As String() = Directory.GetFiles(gSystemConfig.InputDirectory, "*.dig")
                     If mFiles IsNot Nothing AndAlso mFiles.Length > 0 Then
                         For Each mFileName As String In mFiles
                             Dim fTXT As FileInfo = New FileInfo(mFileName)
-                            destinationDirectory = gSystemConfig.InputDirectory
+                            ' The folder the error handler takes the failed files from: the input
+                            ' folder until the file's set has been moved to its series folder.
+                            Dim destinationDirectory As String = gSystemConfig.InputDirectory
                             Dim mHeaderStream As StreamReader = Nothing
                             Dim mFileStream As StreamReader = Nothing
                             Dim mFileComStream As StreamReader = Nothing

@@ -26,11 +26,9 @@ Namespace DataLayer.Interfaces
         End Sub
 
         Public Sub ImportDocuments()
-            Dim Factura As CLS_InterfaseGenericOperationInfo = Nothing
             Try
                 If gSystemConfig IsNot Nothing Then
                     If Not String.IsNullOrEmpty(gSystemConfig.InputDirectory) Then
-                        Dim InputPath As String = ""
                         Dim PathsList As String() = System.IO.Directory.GetFiles(gSystemConfig.InputDirectory, "*.txt")
                         If PathsList IsNot Nothing AndAlso PathsList.Length > 0 Then
                             For Each sFileName As String In PathsList
@@ -38,8 +36,8 @@ Namespace DataLayer.Interfaces
                                 Dim file As System.IO.StreamReader = Nothing
                                 ' Each file starts with no invoice of its own, and until it is moved
                                 ' the error handler takes it from the input folder.
-                                Factura = Nothing
-                                InputPath = gSystemConfig.InputDirectory
+                                Dim Factura As CLS_InterfaseGenericOperationInfo = Nothing
+                                Dim InputPath As String = gSystemConfig.InputDirectory
                                 Try
                                     ' A three-letter pattern such as "*.txt" also matches longer
                                     ' extensions like ".txtx" in Directory.GetFiles, so the exact
