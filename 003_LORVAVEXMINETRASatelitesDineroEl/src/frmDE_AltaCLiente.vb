@@ -24,7 +24,7 @@ Public Class frmDE_AltaCLiente
             If String.IsNullOrEmpty(TarjetaDEClienteTextEdit.Text) = False Then
                 ' Only the card number is trimmed; name, RFC and email go to the checks and the
                 ' registration exactly as typed.
-                TarjetaDE_Ingresada = TarjetaDEClienteTextEdit.Text.ToString.Trim()
+                TarjetaDE_Ingresada = TarjetaDEClienteTextEdit.Text.Trim()
 
                 ' Whitespace-only input counts as empty here.
                 If sNombreCliente.Trim() = "" Or sRFCcliente.Trim() = "" Or sEmailCliente.Trim() = "" Then
@@ -36,15 +36,15 @@ Public Class frmDE_AltaCLiente
                 '- Tarjeta del Cliente esté en el Pool de Tarjetas y en estatus "Stock" no Asignada:
 
                 'Correo Spoofing (Válidar que el mismo mail no esté registrado con otro RFC)
-                Dim DE_BussinesLayer As CLS_ConsultaSaldoDEbal = New CLS_ConsultaSaldoDEbal
+                Dim ConsultaSaldoDE As New CLS_ConsultaSaldoDEbal
 
-                If DE_BussinesLayer.TarjetaDE_ExisteSinAsignar(TarjetaDE_Ingresada) = False Then
+                If ConsultaSaldoDE.TarjetaDE_ExisteSinAsignar(TarjetaDE_Ingresada) = False Then
                     MessageBox.Show("Tarjeta de Dinero Electrónico no existe en el Pool de Tarjetas o ya fué asignada.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 Else
                     ' The email is checked only after the card is confirmed to be in stock and
                     ' unassigned, so a bad card is always reported first.
-                    If DE_BussinesLayer.UserEmail_ExisteRegistrado(sEmailCliente) = True Then
+                    If ConsultaSaldoDE.UserEmail_ExisteRegistrado(sEmailCliente) = True Then
                         MessageBox.Show("Correo Electrónico del Cliente ya existe en la Base de Datos de Dinero Electrónico.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
                     End If

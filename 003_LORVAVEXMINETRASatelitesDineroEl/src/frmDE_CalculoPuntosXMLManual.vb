@@ -11,15 +11,15 @@ Public Class frmDE_CalculoPuntosXMLManual
         End Try
     End Sub
 
-    Private Sub btnGuardar_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnConsultar.ItemClick
+    Private Sub btnConsultar_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnConsultar.ItemClick
         Dim TarjetaDeCliente As String = ""
         Dim nombreDeLaFactura As String = ""
         Me.Cursor = Cursors.WaitCursor
         Try
             Dim Num_Referencia As String = NumFacturaTextBox1.Text
 
-            If CStr(TarjetaDEClienteTextEdit.Text) <> "" Then
-                TarjetaDeCliente = TarjetaDEClienteTextEdit.Text.ToString.Trim
+            If TarjetaDEClienteTextEdit.Text <> "" Then
+                TarjetaDeCliente = TarjetaDEClienteTextEdit.Text.Trim
 
                 ' A card of only spaces passes the outer check but is caught here.
                 If TarjetaDeCliente.Trim = "" Or Num_Referencia.Trim = "" Then
@@ -39,7 +39,7 @@ Public Class frmDE_CalculoPuntosXMLManual
 
                 ' An invoice counts as already rewarded only when a row has Procesado = 'True' and
                 ' num_doc > 0. The parsed Long is inserted, so only digits reach the query text.
-                oDT = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(CStr("SELECT * FROM " & BookInfo.HeaderTableName & " WHERE NumReferencia=" & NumReferenciaValor.ToString() & " AND Procesado = 'True' AND num_doc>0"), LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+                oDT = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable("SELECT * FROM " & BookInfo.HeaderTableName & " WHERE NumReferencia=" & NumReferenciaValor.ToString() & " AND Procesado = 'True' AND num_doc>0", LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK)
                 ' A null table is treated as no earlier award.
                 If oDT IsNot Nothing Then
                     If oDT.Rows.Count > 0 Then
@@ -50,7 +50,7 @@ Public Class frmDE_CalculoPuntosXMLManual
 
                 ' Built from the trimmed text, not the parsed value, so leading zeros stay: "007"
                 ' makes "XMLfactura007.xml" while the query above matches 7.
-                nombreDeLaFactura = "XMLfactura" & Num_Referencia.ToString.Trim & ".xml"
+                nombreDeLaFactura = "XMLfactura" & Num_Referencia.Trim & ".xml"
 
                 Dim PuntosXML = New frmDE_CalculoPuntosXML
                 PuntosXML.Prop_nombreXML = nombreDeLaFactura

@@ -12,8 +12,8 @@ Public Class frmDE_CargoPOS
 
             TarjetaDEClienteTextEdit.Properties.MaxLength = 16
 
-            Dim clsVentasRedondas As New CLS_ConsultaSaldoDEbal
-            dtPropiedadesPOS = clsVentasRedondas.catalogoPropiedadesPOS()
+            Dim consultaSaldo As New CLS_ConsultaSaldoDEbal
+            dtPropiedadesPOS = consultaSaldo.catalogoPropiedadesPOS()
 
             PuntoDeVentaComboBox.DataSource = dtPropiedadesPOS
             PuntoDeVentaComboBox.DisplayMember = "DescripcionPOS"
@@ -40,16 +40,16 @@ Public Class frmDE_CargoPOS
             Dim monto As Double = MontoConsumoTextBox3.Text
             Dim numCuenta As String = ""
             If Not String.IsNullOrEmpty(TarjetaDEClienteTextEdit.Text) Then
-                numCuenta = TarjetaDEClienteTextEdit.Text.ToString().Trim
+                numCuenta = TarjetaDEClienteTextEdit.Text.Trim
                 Dim sldGeneral As Double = New CLS_ConsultaSaldoDEbal().ConsultaSaldo(numCuenta)
                 'verificar que el saldo de dinero electronico no sea 0 y que el consumo pueda ser cubierto por el saldo de dinero electronico
                 If sldGeneral = 0 Or sldGeneral < monto Then
                     MessageBox.Show("Saldo de Dinero Electrónico Insuficiente.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
-                Dim clsVentasRedondas As New CLS_CargaAybChequeBAL()
-                clsVentasRedondas.ConnectionString = CONFIG.CONN_STRING_BOOK
-                Dim cargoConsumido As Integer = clsVentasRedondas.CargarCheque(numCuenta, POS, referencia, monto)
+                Dim cargAyB As New CLS_CargaAybChequeBAL()
+                cargAyB.ConnectionString = CONFIG.CONN_STRING_BOOK
+                Dim cargoConsumido As Integer = cargAyB.CargarCheque(numCuenta, POS, referencia, monto)
                 'si el cargo quedó registrado mostrar mensaje de completado
                 If cargoConsumido = 1 Then
                     MessageBox.Show("Cargo del Consumo registrado correctamente.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -108,11 +108,6 @@ Namespace Classes
       Try
         Dim frmOpcion As New Frm_AbonarSaldo()
 
-        If Not Me.ParameterList Is Nothing AndAlso Me.ParameterList.Count > 0 Then
-        Else
-
-        End If
-
         ' With a ParentForm the form opens as a non-modal MDI child. Otherwise it opens as a modal
         ' dialog.
         If Not Me.ParentForm Is Nothing Then
@@ -160,7 +155,7 @@ Namespace Classes
       Dim ExitCode As Integer = 1
       Try
         ' Connects to the local pipe named by Server. Connect has no timeout and blocks until the
-        ' waiting process has created the pipe. ClientStream is shared so ProgressPerce can write
+        ' waiting process has created the pipe. ClientStream is shared so ProgressPercent can write
         ' to it, and it must be connected before the first progress event.
         ClientStream = New NamedPipeClientStream(Server)
         Dim chkBAL As New CLS_ChkDE_BAL()
@@ -168,7 +163,7 @@ Namespace Classes
 
 
         ' The handler is attached before the check starts so every percentage is forwarded.
-        AddHandler chkBAL.ProgressPercent, AddressOf ProgressPerce
+        AddHandler chkBAL.ProgressPercent, AddressOf ProgressPercent
         chkBAL.ExecuteAssemblyBookStructure()
         ExitCode = 0
       Catch ex As Exception
@@ -186,9 +181,8 @@ Namespace Classes
     ''' 45 becomes "[PROGRESS]45" (12 bytes). The reader must split on the prefix, because
     ''' consecutive writes may arrive together.
     ''' </summary>
-    Private Sub ProgressPerce(porcentaje As Integer)
+    Private Sub ProgressPercent(porcentaje As Integer)
       SendMessage("[PROGRESS]" & porcentaje.ToString())
-      Return
     End Sub
 
     Private Sub SendMessage(ByVal Message As String)
@@ -373,13 +367,9 @@ Namespace Classes
         'Armando formaPagoDE_UsoPuntos_IntDev
         Dim bookBal As New CLS_Book()
 
-        Dim Formapago_Book As CLS_Book_Document = Nothing
-        Dim info As New CLS_BookInfo
+        Dim info As CLS_BookInfo = bookBal.GetBook(bookStr)
 
-
-        info = bookBal.GetBook(bookStr)
-
-        Formapago_Book = New CLS_Book_Document(info)
+        Dim Formapago_Book As New CLS_Book_Document(info)
         ' The loaded document must have a header row. Rows(0) throws otherwise, and the Catch
         ' below reports it.
         Formapago_Book.SetNumDocto(idNumDoc_BitacoraPuntoDeVenta)
@@ -411,16 +401,13 @@ Namespace Classes
         totPuntos = puntosAcancelar
 
 
-        Dim factura As String = ""
-        Dim cadDB As String = ""
-        Dim myDB As Integer = 92433
+        Dim IdEmpresa As Integer = 92433
 
-        cadDB = LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString
+        Dim cadDB As String = LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString
 
+        Dim cadDE As String = My.Forms.frmDE_CalculoPuntosXML.GetStringConexion_DE(IdEmpresa)
 
-        factura = My.Forms.frmDE_CalculoPuntosXML.GetStringConexion_DE(myDB)
-
-        Dim cargAyB As New CLS_CargaAybChequeBAL With {.ConnectionString = factura}
+        Dim cargAyB As New CLS_CargaAybChequeBAL With {.ConnectionString = cadDE}
         ' NumReferencia must parse as Long, or CLng throws after the copy is already saved.
         Dim res As Integer = cargAyB.CreditoSaldo(TarjetaDE, Puntoventa, CLng(NumReferencia), totPuntos)
 
