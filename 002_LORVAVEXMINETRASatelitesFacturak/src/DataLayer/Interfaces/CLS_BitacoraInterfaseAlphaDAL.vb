@@ -73,7 +73,7 @@ Namespace DataLayer.Interfaces
                         If Not IsDBNull(Row.Item(FieldName.Evento)) Then .Evento = Row.Item(FieldName.Evento)
                         If Not IsDBNull(Row.Item(FieldName.Descripcion)) Then .Descripcion = Row.Item(FieldName.Descripcion)
                         If Not IsDBNull(Row.Item(FieldName.UsuarioEvento)) Then .UsuarioEvento = Row.Item(FieldName.UsuarioEvento)
-                        If Not IsDBNull(Row.Item(FieldName.Messsage)) Then .Message = Row.Item(FieldName.Messsage)
+                        If Not IsDBNull(Row.Item(FieldName.Message)) Then .Message = Row.Item(FieldName.Message)
                     End With
                     Return BitacoraInfo
                 End If

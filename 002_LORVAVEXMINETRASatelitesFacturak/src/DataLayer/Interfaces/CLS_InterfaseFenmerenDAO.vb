@@ -36,7 +36,7 @@ Public Class CLS_InterfaseFenmerenDAO
                     Dim mFiles As String() = Directory.GetFiles(gSystemConfig.InputDirectory, "*.dig")
                     If mFiles IsNot Nothing AndAlso mFiles.Length > 0 Then
                         For Each mFileName As String In mFiles
-                            Dim fTXT As FileInfo = New FileInfo(mFileName)
+                            Dim fDig As FileInfo = New FileInfo(mFileName)
                             ' The folder the error handler takes the failed files from: the input
                             ' folder until the file's set has been moved to its series folder.
                             Dim destinationDirectory As String = gSystemConfig.InputDirectory
@@ -46,20 +46,20 @@ Public Class CLS_InterfaseFenmerenDAO
                             Try
                                 ' Files failing this test are skipped without error and stay in
                                 ' the input folder.
-                                If String.Compare(fTXT.Extension, ".dig", True) = 0 Then
-                                    Dim fileNameTxt As String = fTXT.FullName
-                                    Dim fileNamePdf As String = Replace(fTXT.FullName, fTXT.Extension, ".CPO")
-                                    Dim fileNameDoc As String = Replace(fTXT.FullName, fTXT.Extension, ".com")
+                                If String.Compare(fDig.Extension, ".dig", True) = 0 Then
+                                    Dim fileNameDig As String = fDig.FullName
+                                    Dim fileNameCpo As String = Replace(fDig.FullName, fDig.Extension, ".CPO")
+                                    Dim fileNameCom As String = Replace(fDig.FullName, fDig.Extension, ".com")
 
                                     ' A .dig without its .CPO throws into the per-file handler, so
                                     ' that file takes the error path. The .com file is optional.
-                                    If File.Exists(fileNameTxt) AndAlso File.Exists(fileNamePdf) Then
+                                    If File.Exists(fileNameDig) AndAlso File.Exists(fileNameCpo) Then
                                         '--prepara los archivos a procesar
-                                        mHeaderStream = New StreamReader(fileNameTxt, System.Text.Encoding.UTF8)
-                                        mFileStream = New StreamReader(fileNamePdf, System.Text.Encoding.UTF8)
+                                        mHeaderStream = New StreamReader(fileNameDig, System.Text.Encoding.UTF8)
+                                        mFileStream = New StreamReader(fileNameCpo, System.Text.Encoding.UTF8)
                                         ' The .com file is read with the system ANSI code page,
                                         ' unlike the UTF-8 header and detail files.
-                                        If File.Exists(fileNameDoc) Then mFileComStream = New StreamReader(fileNameDoc, System.Text.Encoding.Default)
+                                        If File.Exists(fileNameCom) Then mFileComStream = New StreamReader(fileNameCom, System.Text.Encoding.Default)
                                         If mHeaderStream IsNot Nothing Then
                                             Dim headerData As String = mHeaderStream.ReadToEnd
                                             If headerData IsNot Nothing Then
@@ -95,7 +95,7 @@ Public Class CLS_InterfaseFenmerenDAO
                                                     ' When a .com file exists, field 16 is replaced by a
                                                     ' fixed RFC. IIf evaluates both branches, so field
                                                     ' 16 is read either way.
-                                                    .Receptor.Rfc = IIf(File.Exists(fileNameDoc), "XEXX010101000", GetStringValue(mHeader, 16))
+                                                    .Receptor.Rfc = IIf(File.Exists(fileNameCom), "XEXX010101000", GetStringValue(mHeader, 16))
                                                     .Receptor.NombreComercial = GetStringValue(mHeader, 17)
                                                     .Receptor.RazonSocial = GetStringValue(mHeader, 18)
                                                     .Receptor.DomicilioFical.Calle = GetStringValue(mHeader, 19)
@@ -147,7 +147,7 @@ Public Class CLS_InterfaseFenmerenDAO
                                                     If mHeader.Length > 56 Then .ISHPorciento = GetDecimalValue(mHeader, 56)
                                                     If mHeader.Length > 57 Then .ISHImporte = GetDecimalValue(mHeader, 57)
                                                     ' Only the file name, without its folder, is stored.
-                                                    .FacturakFileNameTXT = fTXT.Name 'Esta propiedad sera desplegada en la grilla de pendientes
+                                                    .FacturakFileNameTXT = fDig.Name 'Esta propiedad sera desplegada en la grilla de pendientes
                                                     If mHeader.Length > 58 Then .NumCtaPago = GetStringValue(mHeader, 58)
                                                     If mHeader.Length > 59 Then .SerieFolioFiscalOriginal = GetStringValue(mHeader, 59)
                                                     If mHeader.Length > 60 Then .FolioFiscalOriginal = GetStringValue(mHeader, 60)
@@ -233,7 +233,7 @@ Public Class CLS_InterfaseFenmerenDAO
                                                         item.Detalle.Add(detail)
                                                     End If
                                                 End While
-                                                If File.Exists(fileNameDoc) Then
+                                                If File.Exists(fileNameCom) Then
                                                     ' ReadToEnd takes the whole .com file at once, so
                                                     ' this loop body runs a single time and the file is
                                                     ' one record. item.CCE therefore ends as a
@@ -360,22 +360,22 @@ Public Class CLS_InterfaseFenmerenDAO
                                                 If Not IsWithinDirectory(monthDirectory, targetDirectory) Then Throw New Exception("La serie del documento no es un nombre de carpeta válido.")
                                                 destinationDirectory = targetDirectory
                                                 If Not Directory.Exists(destinationDirectory) Then Directory.CreateDirectory(destinationDirectory)
-                                                Dim fileNewNameTxt As String = Path.Combine(destinationDirectory, fTXT.Name)
-                                                Dim fileNewNamePdf As String = Path.Combine(destinationDirectory, Replace(fTXT.Name, fTXT.Extension, ".CPO"))
-                                                Dim fileNewNameDoc As String = Path.Combine(destinationDirectory, Replace(fTXT.Name, fTXT.Extension, ".com"))
+                                                Dim fileNewNameDig As String = Path.Combine(destinationDirectory, fDig.Name)
+                                                Dim fileNewNameCpo As String = Path.Combine(destinationDirectory, Replace(fDig.Name, fDig.Extension, ".CPO"))
+                                                Dim fileNewNameCom As String = Path.Combine(destinationDirectory, Replace(fDig.Name, fDig.Extension, ".com"))
                                                 ' File.Move does not overwrite, so earlier files
                                                 ' with the same names in the target folder are
                                                 ' deleted first; reimporting a set replaces the
                                                 ' filed copy.
-                                                If File.Exists(fileNewNameTxt) Then File.Delete(fileNewNameTxt)
-                                                If File.Exists(fileNewNamePdf) Then File.Delete(fileNewNamePdf)
-                                                If File.Exists(fileNewNameDoc) Then File.Delete(fileNewNameDoc)
+                                                If File.Exists(fileNewNameDig) Then File.Delete(fileNewNameDig)
+                                                If File.Exists(fileNewNameCpo) Then File.Delete(fileNewNameCpo)
+                                                If File.Exists(fileNewNameCom) Then File.Delete(fileNewNameCom)
                                                 ' Files are moved before Insert, so if Insert fails
                                                 ' the set already sits in the series folder, and
                                                 ' that folder is what the error handler receives.
-                                                File.Move(fileNameTxt, fileNewNameTxt)
-                                                File.Move(fileNamePdf, fileNewNamePdf)
-                                                If File.Exists(fileNameDoc) Then File.Move(fileNameDoc, fileNewNameDoc)
+                                                File.Move(fileNameDig, fileNewNameDig)
+                                                File.Move(fileNameCpo, fileNewNameCpo)
+                                                If File.Exists(fileNameCom) Then File.Move(fileNameCom, fileNewNameCom)
                                                 Me.Insert(item)
                                             End If
                                         End If
@@ -398,12 +398,12 @@ Public Class CLS_InterfaseFenmerenDAO
                                 End If
                                 ' The message carries the .dig name; SetNewMensaje logs it for
                                 ' automatic runs.
-                                Dim msg As String = "ErrorImportacion:" & fTXT.Name & ":" & ex.Message
+                                Dim msg As String = "ErrorImportacion:" & fDig.Name & ":" & ex.Message
                                 ex = New CoreException(ex.Message, msg)
                                 '--Manda a una carpeta de ERROR los documentos que presentaron problema.
-                                CoreException.CoreException_MoverArchivosImportacion_AError(fTXT.Name, destinationDirectory)
+                                CoreException.CoreException_MoverArchivosImportacion_AError(fDig.Name, destinationDirectory)
                                 '--Manda un mail avisando que hubo error en los documentos que se intentaron importar
-                                CoreException.CoreException_EnviarCorreoError("ErrorImportacion:" & fTXT.Name, "")
+                                CoreException.CoreException_EnviarCorreoError("ErrorImportacion:" & fDig.Name, "")
                                 '--agregado este codigo para bitacorizar los mensajes de error cuando realiza importaciones automaticas
                                 SetNewMensaje(msg)
                             End Try

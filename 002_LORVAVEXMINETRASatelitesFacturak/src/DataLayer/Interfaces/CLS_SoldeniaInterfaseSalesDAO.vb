@@ -46,8 +46,7 @@ Namespace DataLayer.Interfaces
                                         Dim FullPathFileName As String = fileInfo.FullName
                                         If System.IO.File.Exists(FullPathFileName) Then
                                             file = New System.IO.StreamReader(FullPathFileName, System.Text.Encoding.UTF8)
-                                            If file Is Nothing Then
-                                            Else
+                                            If file IsNot Nothing Then
                                                 ' Hashtable returns Nothing for a missing key, so a
                                                 ' header field absent from the file leaves the
                                                 ' matching property set to Nothing rather than

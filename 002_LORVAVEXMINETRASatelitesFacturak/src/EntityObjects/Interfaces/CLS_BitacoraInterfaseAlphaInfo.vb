@@ -17,7 +17,7 @@ Namespace EntityObjects.Interfaces
             Public Const Evento As String = "Evento"
             Public Const Descripcion As String = "Descripcion"
             Public Const UsuarioEvento As String = "UsuarioEvento"
-            Public Const Messsage As String = "Message"
+            Public Const Message As String = "Message"
         End Class
     End Class
 End Namespace
