@@ -50,10 +50,10 @@ Public Class CLS_SUBSETSBAL
         If _subSE IsNot Nothing Then
             Subset = _subSE
         Else
-            Dim NewReportId As Integer = New CLS_Book().GetId("PuntosDeVenta")
+            Dim NewSourceId As Integer = New CLS_Book().GetId("PuntosDeVenta")
             ' If the book cannot be found (Id of 0 or less), nothing is saved and the function
             ' returns Nothing.
-            If NewReportId > 0 Then
+            If NewSourceId > 0 Then
                 _subSE = New InternalBooks.CLS_SubsetInfo
                 _subSE.AllowEdit = True
                 _subSE.AllowNew = True
@@ -63,7 +63,7 @@ Public Class CLS_SUBSETSBAL
                 _subSE.DisplayExcelButton = True
                 _subSE.DisplayPreviewButton = True
                 _subSE.MultiSelect = True
-                _subSE.SourceId = NewReportId
+                _subSE.SourceId = NewSourceId
                 ' SourceType matches where SourceId came from. It is 1 for Ids from CLS_Book, 2
                 ' for Ids from CLS_Template, and 3 for Ids from ReportBAL.
                 _subSE.SourceType = 1
@@ -84,8 +84,8 @@ Public Class CLS_SUBSETSBAL
         If _subSE IsNot Nothing Then
             Subset = _subSE
         Else
-            Dim NewReportId As Integer = New CLS_Book().GetId("PROSPECTOS")
-            If NewReportId > 0 Then
+            Dim NewSourceId As Integer = New CLS_Book().GetId("PROSPECTOS")
+            If NewSourceId > 0 Then
                 _subSE = New InternalBooks.CLS_SubsetInfo
                 _subSE.AllowEdit = True
                 _subSE.AllowNew = True
@@ -95,7 +95,7 @@ Public Class CLS_SUBSETSBAL
                 _subSE.DisplayExcelButton = True
                 _subSE.DisplayPreviewButton = True
                 _subSE.MultiSelect = True
-                _subSE.SourceId = NewReportId
+                _subSE.SourceId = NewSourceId
                 _subSE.SourceType = 1
                 _subSE.Title = "PROSPECTOS"
                 _subSE.Id = _subSB.Save(_subSE)
@@ -112,8 +112,8 @@ Public Class CLS_SUBSETSBAL
         If _subSE IsNot Nothing Then
             Subset = _subSE
         Else
-            Dim NewReportId As Integer = New CLS_Book().GetId("TarjetasDineroElectr")
-            If NewReportId > 0 Then
+            Dim NewSourceId As Integer = New CLS_Book().GetId("TarjetasDineroElectr")
+            If NewSourceId > 0 Then
                 _subSE = New InternalBooks.CLS_SubsetInfo
                 _subSE.AllowEdit = True
                 _subSE.AllowNew = True
@@ -123,7 +123,7 @@ Public Class CLS_SUBSETSBAL
                 _subSE.DisplayExcelButton = True
                 _subSE.DisplayPreviewButton = True
                 _subSE.MultiSelect = True
-                _subSE.SourceId = NewReportId
+                _subSE.SourceId = NewSourceId
                 _subSE.SourceType = 1
                 _subSE.Title = "POOL DE TARJETAS"
                 _subSE.Id = _subSB.Save(_subSE)
@@ -145,8 +145,8 @@ Public Class CLS_SUBSETSBAL
             If _subSE IsNot Nothing Then
                 Subset = _subSE
             Else
-                Dim NewReportId As Integer = ReportBAL.GetId("Movimientos")
-                If NewReportId > 0 Then
+                Dim NewSourceId As Integer = ReportBAL.GetId("Movimientos")
+                If NewSourceId > 0 Then
                     _subSE = New InternalBooks.CLS_SubsetInfo
                     _subSE.AllowEdit = True
                     _subSE.AllowNew = True
@@ -156,7 +156,7 @@ Public Class CLS_SUBSETSBAL
                     _subSE.DisplayExcelButton = True
                     _subSE.DisplayPreviewButton = True
                     _subSE.MultiSelect = True
-                    _subSE.SourceId = NewReportId
+                    _subSE.SourceId = NewSourceId
                     ' The source is a report Id from ReportBAL, which is why this uses SourceType
                     ' 3 and not 1.
                     _subSE.SourceType = 3
@@ -212,8 +212,8 @@ Public Class CLS_SUBSETSBAL
         If _subSE IsNot Nothing Then
             Subset = _subSE
         Else
-            Dim NewReportId As Integer = New CLS_Book().GetId("eClient")
-            If NewReportId > 0 Then
+            Dim NewSourceId As Integer = New CLS_Book().GetId("eClient")
+            If NewSourceId > 0 Then
                 _subSE = New InternalBooks.CLS_SubsetInfo
                 _subSE.AllowEdit = True
                 _subSE.AllowNew = True
@@ -223,7 +223,7 @@ Public Class CLS_SUBSETSBAL
                 _subSE.DisplayExcelButton = True
                 _subSE.DisplayPreviewButton = True
                 _subSE.MultiSelect = True
-                _subSE.SourceId = NewReportId
+                _subSE.SourceId = NewSourceId
                 _subSE.SourceType = 1
                 _subSE.Title = "TODOS LOS CLIENTES"
                 _subSE.Id = _subSB.Save(_subSE)
@@ -248,8 +248,8 @@ Public Class CLS_SUBSETSBAL
             Dim _ObjBookAltaSocio As CLS_Template = New CLS_Template(ObjBook.TemplateId)
             ' The source Id comes from the template looked up by name. The eClient book read above
             ' is not used for that Id.
-            Dim NewReportId As Integer = New CLS_Template("AltaSocio").Id
-            If NewReportId > 0 Then
+            Dim NewSourceId As Integer = New CLS_Template("AltaSocio").Id
+            If NewSourceId > 0 Then
                 '///  no borrar esta linea ni la siguiente, ya que se esta creando el subconjunto y esta codigo es para la creacion de los subconjuntos.
 
                 _subSE = New InternalBooks.CLS_SubsetInfo
@@ -261,7 +261,7 @@ Public Class CLS_SUBSETSBAL
                 _subSE.DisplayExcelButton = True
                 _subSE.DisplayPreviewButton = True
                 _subSE.MultiSelect = True
-                _subSE.SourceId = NewReportId
+                _subSE.SourceId = NewSourceId
                 _subSE.SourceType = 2
                 _subSE.Title = "ALTA SOCIOS"
                 _subSE.Id = _subSB.Save(_subSE)
@@ -278,8 +278,8 @@ Public Class CLS_SUBSETSBAL
         If _subSE IsNot Nothing Then
             Subset = _subSE
         Else
-            Dim NewReportId As Integer = New CLS_Book().GetId("DE_Giro")
-            If NewReportId > 0 Then
+            Dim NewSourceId As Integer = New CLS_Book().GetId("DE_Giro")
+            If NewSourceId > 0 Then
                 _subSE = New InternalBooks.CLS_SubsetInfo
                 _subSE.AllowEdit = True
                 _subSE.AllowNew = True
@@ -289,7 +289,7 @@ Public Class CLS_SUBSETSBAL
                 _subSE.DisplayExcelButton = True
                 _subSE.DisplayPreviewButton = True
                 _subSE.MultiSelect = True
-                _subSE.SourceId = NewReportId
+                _subSE.SourceId = NewSourceId
                 _subSE.SourceType = 1
                 _subSE.Title = "GIROS"
                 _subSE.Id = _subSB.Save(_subSE)
@@ -306,8 +306,8 @@ Public Class CLS_SUBSETSBAL
         If _subSE IsNot Nothing Then
             Subset = _subSE
         Else
-            Dim NewReportId As Integer = New CLS_Book().GetId("DE_UsoCFDI")
-            If NewReportId > 0 Then
+            Dim NewSourceId As Integer = New CLS_Book().GetId("DE_UsoCFDI")
+            If NewSourceId > 0 Then
                 _subSE = New InternalBooks.CLS_SubsetInfo
                 _subSE.AllowEdit = True
                 _subSE.AllowNew = True
@@ -317,7 +317,7 @@ Public Class CLS_SUBSETSBAL
                 _subSE.DisplayExcelButton = True
                 _subSE.DisplayPreviewButton = True
                 _subSE.MultiSelect = True
-                _subSE.SourceId = NewReportId
+                _subSE.SourceId = NewSourceId
                 _subSE.SourceType = 1
                 _subSE.Title = "USOCFDI"
                 _subSE.Id = _subSB.Save(_subSE)
@@ -334,8 +334,8 @@ Public Class CLS_SUBSETSBAL
         If _subSE IsNot Nothing Then
             Subset = _subSE
         Else
-            Dim NewReportId As Integer = New CLS_Book().GetId("DE_RegimenFiscal")
-            If NewReportId > 0 Then
+            Dim NewSourceId As Integer = New CLS_Book().GetId("DE_RegimenFiscal")
+            If NewSourceId > 0 Then
                 _subSE = New InternalBooks.CLS_SubsetInfo
                 _subSE.AllowEdit = True
                 _subSE.AllowNew = True
@@ -345,7 +345,7 @@ Public Class CLS_SUBSETSBAL
                 _subSE.DisplayExcelButton = True
                 _subSE.DisplayPreviewButton = True
                 _subSE.MultiSelect = True
-                _subSE.SourceId = NewReportId
+                _subSE.SourceId = NewSourceId
                 _subSE.SourceType = 1
                 _subSE.Title = "REGIMEN FISCAL"
                 _subSE.Id = _subSB.Save(_subSE)
@@ -500,8 +500,8 @@ Public Class CLS_SUBSETSBAL
             Dim ObjBook As CLS_BookInfo
             ObjBook = New CLS_Book().GetBook("eClient")
             Dim _ObjBookAltaSocio As CLS_Template = New CLS_Template(ObjBook.TemplateId)
-            Dim NewReportId As Integer = New CLS_Template("AltaSocio").Id
-            If NewReportId > 0 Then
+            Dim NewSourceId As Integer = New CLS_Template("AltaSocio").Id
+            If NewSourceId > 0 Then
                 '///  no borrar esta linea ni la siguiente, ya que se esta creando el subconjunto y esta codigo es para la creacion de los subconjuntos.
 
                 _subSE = New InternalBooks.CLS_SubsetInfo
@@ -513,7 +513,7 @@ Public Class CLS_SUBSETSBAL
                 _subSE.DisplayExcelButton = True
                 _subSE.DisplayPreviewButton = True
                 _subSE.MultiSelect = True
-                _subSE.SourceId = NewReportId
+                _subSE.SourceId = NewSourceId
                 ' The filter is linked only when this subset is created for the first time. An
                 ' existing subset keeps whatever FilterId it already has.
                 _subSE.FilterId = GetorCreateFilterSociosInactivos(ObjBook.Id)
@@ -536,9 +536,9 @@ Public Class CLS_SUBSETSBAL
             Dim _subSE As InternalBooks.CLS_SubsetInfo = _subSB.GetSubSetConfiguration("SALDOS")
             ' The report is looked up with GetReport, not GetId, so it has to exist for its Id to
             ' be read.
-            Dim NewReportId As Integer = ReportBAL.GetReport("API_TarjetasDineroElectronico").Id
+            Dim NewSourceId As Integer = ReportBAL.GetReport("API_TarjetasDineroElectronico").Id
 
-            If NewReportId > 0 Then
+            If NewSourceId > 0 Then
                 ' This view is read-only. Unlike the other subsets, AllowEdit and AllowNew are
                 ' False, and the source is a report (SourceType 3).
                 _subSE = New InternalBooks.CLS_SubsetInfo With {
@@ -551,7 +551,7 @@ Public Class CLS_SUBSETSBAL
                     .DisplayExcelButton = True,
                     .DisplayPreviewButton = True,
                     .MultiSelect = True,
-                    .SourceId = NewReportId,
+                    .SourceId = NewSourceId,
                     .SourceType = 3,
                     .Title = "SALDOS"
                 }

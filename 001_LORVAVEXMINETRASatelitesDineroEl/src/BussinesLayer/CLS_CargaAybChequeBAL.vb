@@ -77,12 +77,12 @@ Public Class CLS_CargaAybChequeBAL
 
 
 
-            Dim mesAnioMat = validaMesAnioProceso(FechaPoliza)
+            Dim mensajePeriodo = validaMesAnioProceso(FechaPoliza)
 
             ' A non-empty message means the date is outside the processing period. It is thrown
             ' here, so no rows are built for that period.
-            If mesAnioMat <> "" Then
-                Throw New Exception(mesAnioMat)
+            If mensajePeriodo <> "" Then
+                Throw New Exception(mensajePeriodo)
             End If
 
             ' The Insert helpers read fechaPoliza_ instead of taking a parameter, so it must be
@@ -253,10 +253,10 @@ Public Class CLS_CargaAybChequeBAL
 
 
 
-            Dim mesAnioMat = validaMesAnioProceso(FechaPoliza)
+            Dim mensajePeriodo = validaMesAnioProceso(FechaPoliza)
 
-            If mesAnioMat <> "" Then
-                Throw New Exception(mesAnioMat)
+            If mensajePeriodo <> "" Then
+                Throw New Exception(mensajePeriodo)
             End If
 
             fechaPoliza_ = FechaPoliza
@@ -400,10 +400,10 @@ Public Class CLS_CargaAybChequeBAL
 
 
 
-            Dim mesAnioMat = validaMesAnioProceso(FechaPoliza)
+            Dim mensajePeriodo = validaMesAnioProceso(FechaPoliza)
 
-            If mesAnioMat <> "" Then
-                Throw New Exception(mesAnioMat)
+            If mensajePeriodo <> "" Then
+                Throw New Exception(mensajePeriodo)
             End If
 
             fechaPoliza_ = FechaPoliza
@@ -547,10 +547,10 @@ Public Class CLS_CargaAybChequeBAL
             Dim FechaPoliza As Date = Now
 
 
-            Dim mesAnioMat = validaMesAnioProceso(FechaPoliza)
+            Dim mensajePeriodo = validaMesAnioProceso(FechaPoliza)
 
-            If mesAnioMat <> "" Then
-                Throw New Exception(mesAnioMat)
+            If mensajePeriodo <> "" Then
+                Throw New Exception(mensajePeriodo)
             End If
 
             fechaPoliza_ = FechaPoliza
@@ -690,9 +690,7 @@ Public Class CLS_CargaAybChequeBAL
     Private Sub obtenIdCapturaDePoliza()
         Try
 
-            Dim PolicyConfigInfo As New CLS_PolicyConfigInfo
-
-            PolicyConfigInfo = New CLS_PolizaBAL().GetCapturaPolizaCxC_CxP("PolizaCxC")
+            Dim PolicyConfigInfo As CLS_PolicyConfigInfo = New CLS_PolizaBAL().GetCapturaPolizaCxC_CxP("PolizaCxC")
 
             ' When the lookup returns Nothing the field is left unchanged rather than reset.
             If Not PolicyConfigInfo Is Nothing Then

@@ -260,7 +260,7 @@ Namespace BussinesLayer
                 DevExpress.XtraSplashScreen.SplashScreenManager.Default.SetWaitFormDescription("Construyendo accesos directos...")
             End If
 
-            Dim nParentIdEnf, nParentId As Integer
+            Dim nParentIdModulo, nParentId As Integer
 
             Dim mbal As New CoreFoundation.Estuder.BusinessLayer.CLS_RibbonConfiguration
             Dim _RibbonConfig As CoreFoundation.Estuder.EntityObjects.CLS_RibbonConfigurationInfo
@@ -287,13 +287,13 @@ Namespace BussinesLayer
                     _RibbonConfig.ProgramCode = "DINERO ELECTRÓNICO"
 
                     ' The returned id becomes the ParentId of all four sections.
-                    nParentIdEnf = mbal.InsertParent(_RibbonConfig)
+                    nParentIdModulo = mbal.InsertParent(_RibbonConfig)
 
                     ' Seccion Socio
 
                     _RibbonConfig = New CoreFoundation.Estuder.EntityObjects.CLS_RibbonConfigurationInfo
                     _RibbonConfig.Descripcion = "Socio"
-                    _RibbonConfig.ParentId = nParentIdEnf
+                    _RibbonConfig.ParentId = nParentIdModulo
                     _RibbonConfig.Order = 0
                     _RibbonConfig.ItemType = 1
                     _RibbonConfig.ProgramCode = "Socio"
@@ -307,14 +307,14 @@ Namespace BussinesLayer
                     ' The option table is read once and reused by all four loops. Option names are
                     ' matched exactly against the Opcion column, so each name in these lists must
                     ' equal a label passed to CreateMenuOption.
-                    Dim dtSocio As DataTable = mbal.GetOptionMenu()
+                    Dim dtOpciones As DataTable = mbal.GetOptionMenu()
                     For Each opc As String In listSocio
                         _RibbonConfig = New CoreFoundation.Estuder.EntityObjects.CLS_RibbonConfigurationInfo
                         ' When no row matches, Select returns an empty array and GetValue(0)
                         ' throws. The whole ribbon build then stops partway, and any nodes already
                         ' inserted stay in place. A name containing an apostrophe would also break
                         ' this filter expression.
-                        Dim row1 As DataRow = dtSocio.Select(String.Format("Opcion = '{0}'", opc)).GetValue(0)
+                        Dim row1 As DataRow = dtOpciones.Select(String.Format("Opcion = '{0}'", opc)).GetValue(0)
                         ' Column 0 is the menu option id and column 1 is its description. This
                         ' relies on the column order returned by GetOptionMenu.
                         Dim menuItemID As Integer = row1(0)
@@ -334,7 +334,7 @@ Namespace BussinesLayer
 
                     _RibbonConfig = New CoreFoundation.Estuder.EntityObjects.CLS_RibbonConfigurationInfo
                     _RibbonConfig.Descripcion = "Reward"
-                    _RibbonConfig.ParentId = nParentIdEnf
+                    _RibbonConfig.ParentId = nParentIdModulo
                     _RibbonConfig.Order = 0
                     _RibbonConfig.ItemType = 1
                     _RibbonConfig.ProgramCode = "Reward"
@@ -350,7 +350,7 @@ Namespace BussinesLayer
                     listReward.Add("Prospectos")
                     For Each opc As String In listReward
                         _RibbonConfig = New CoreFoundation.Estuder.EntityObjects.CLS_RibbonConfigurationInfo
-                        Dim row1 As DataRow = dtSocio.Select(String.Format("Opcion = '{0}'", opc)).GetValue(0)
+                        Dim row1 As DataRow = dtOpciones.Select(String.Format("Opcion = '{0}'", opc)).GetValue(0)
                         Dim menuItemID As Integer = row1(0)
                         Dim DescripcionMenuItem As String = row1(1)
                         _RibbonConfig.Descripcion = DescripcionMenuItem
@@ -366,7 +366,7 @@ Namespace BussinesLayer
                     ' Seccion Configuracion
                     _RibbonConfig = New CoreFoundation.Estuder.EntityObjects.CLS_RibbonConfigurationInfo
                     _RibbonConfig.Descripcion = "Configuración"
-                    _RibbonConfig.ParentId = nParentIdEnf
+                    _RibbonConfig.ParentId = nParentIdModulo
                     _RibbonConfig.Order = 0
                     _RibbonConfig.ItemType = 1
                     _RibbonConfig.ProgramCode = "Configuración"
@@ -381,7 +381,7 @@ Namespace BussinesLayer
                     listConfig.Add("Pool de tarjetas")
                     For Each opc As String In listConfig
                         _RibbonConfig = New CoreFoundation.Estuder.EntityObjects.CLS_RibbonConfigurationInfo
-                        Dim row As DataRow = dtSocio.Select(String.Format("Opcion = '{0}'", opc)).GetValue(0)
+                        Dim row As DataRow = dtOpciones.Select(String.Format("Opcion = '{0}'", opc)).GetValue(0)
                         Dim menuItemID As Integer = row(0)
                         Dim DescripcionMenuItem As String = row(1)
                         _RibbonConfig.Descripcion = DescripcionMenuItem
@@ -396,7 +396,7 @@ Namespace BussinesLayer
                     'Auditorias
                     _RibbonConfig = New CoreFoundation.Estuder.EntityObjects.CLS_RibbonConfigurationInfo
                     _RibbonConfig.Descripcion = "Auditorias"
-                    _RibbonConfig.ParentId = nParentIdEnf
+                    _RibbonConfig.ParentId = nParentIdModulo
                     _RibbonConfig.Order = 0
                     _RibbonConfig.ItemType = 1
                     _RibbonConfig.ProgramCode = "Auditorias"
@@ -408,7 +408,7 @@ Namespace BussinesLayer
                     listAuditorias.Add("Tarjetas disponibles asignadas")
                     For Each opc As String In listAuditorias
                         _RibbonConfig = New CoreFoundation.Estuder.EntityObjects.CLS_RibbonConfigurationInfo
-                        Dim row As DataRow = dtSocio.Select(String.Format("Opcion = '{0}'", opc)).GetValue(0)
+                        Dim row As DataRow = dtOpciones.Select(String.Format("Opcion = '{0}'", opc)).GetValue(0)
                         Dim menuItemID As Integer = row(0)
                         Dim DescripcionMenuItem As String = row(1)
                         _RibbonConfig.Descripcion = DescripcionMenuItem

@@ -43,8 +43,6 @@ Namespace BussinesLayer
             Dim CurrentId As Integer = 0
             Try
                 If Not eClientInfo Is Nothing Then
-                    Dim eClient As CLS_eClientInfo
-                    eClient = eClientInfo
                     ' Id 0 marks a new client: the data layer inserts it and its return value is
                     ' returned as the id.
                     If eClientInfo.Id = 0 Then
@@ -52,7 +50,7 @@ Namespace BussinesLayer
                     Else
                         ' An update that affects no rows returns 0, the same as the failure value,
                         ' not the client's Id.
-                        CurrentId = If(eClientDAL.Update(eClientInfo) > 0, eClient.Id, 0)
+                        CurrentId = If(eClientDAL.Update(eClientInfo) > 0, eClientInfo.Id, 0)
                     End If
                     Return CurrentId
                 Else

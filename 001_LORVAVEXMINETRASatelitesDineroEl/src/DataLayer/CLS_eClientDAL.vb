@@ -474,9 +474,7 @@ Public Class CLS_eClientDAL
         ' ExecuteScalar yields an object, which is converted implicitly to the Integer return
         ' value. This method has no Try block, unlike the other public members. Its failures reach
         ' the caller with their original exception type and message.
-        Dim result = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteScalar(sqlStatement, Me.ConnectionString)
-
-        Return result
+        Return LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteScalar(sqlStatement, Me.ConnectionString)
 
     End Function
 
@@ -490,9 +488,9 @@ Public Class CLS_eClientDAL
         Try
 
             If Not LORVAVEX.PROCNASA.DataAccess.SqlHelper.StoreProcedureExists(SPName) Then
-                ' The result is not used. Failures come back only as the wrapped exception below,
-                ' which, unlike the other methods, is not written to the console.
-                Dim result2 = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(SP_SQL, Me.ConnectionString)
+                ' Failures come back only as the wrapped exception below, which, unlike the other
+                ' methods, is not written to the console.
+                LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(SP_SQL, Me.ConnectionString)
             End If
 
         Catch ex As Exception

@@ -22,10 +22,10 @@ Public Module MOD_Funciones
     ''' The input is parsed directly as XML text with no decoding step. Malformed XML or a different
     ''' root element throws.
     ''' </summary>
-    Public Function DeserializeConprobante(ByVal ComprobanteB64 As String) As CLS_ComprobanteInfo
+    Public Function DeserializeConprobante(ByVal ComprobanteXml As String) As CLS_ComprobanteInfo
         Try
             Dim oSerializer As XmlSerializer = New XmlSerializer(GetType(CLS_ComprobanteInfo))
-            Dim oStringReader As StringReader = New StringReader(ComprobanteB64)
+            Dim oStringReader As StringReader = New StringReader(ComprobanteXml)
             Return CType(oSerializer.Deserialize(oStringReader), CLS_ComprobanteInfo)
         Catch ex As Exception
             Throw ex
