@@ -71,12 +71,7 @@ Public Class CLS_ConfigDineroElectronicoBAL
     Public Function ValidaConexionDineroElectronico(DineroElectronicoInfo As CLS_ConfigDineroElectronicoInfo) As Boolean
         Try
             If DineroElectronicoInfo IsNot Nothing Then
-                Dim _serverName As String = DineroElectronicoInfo.serverName
-                Dim _bddName As String = DineroElectronicoInfo.BddName
-                Dim _userName As String = DineroElectronicoInfo.UserName
-                Dim _password As String = DineroElectronicoInfo.Password
-
-                If Not SqlHelper.VerifyDatabaseConnection(_serverName, _userName, _password, _bddName) Then
+                If Not SqlHelper.VerifyDatabaseConnection(DineroElectronicoInfo.serverName, DineroElectronicoInfo.UserName, DineroElectronicoInfo.Password, DineroElectronicoInfo.BddName) Then
                     Return False
                 End If
 
